@@ -5,8 +5,6 @@ Imports ExcelAutomation
 Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form
 
-	Public Declare Function GetUserName Lib "advapi32.dll" Alias "GetUserNameA" (ByVal lpBuffer As String, ByRef nsize As Integer) As Integer
-
 	Private Sub frmMain_unLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FormClosed
 		End
 	End Sub

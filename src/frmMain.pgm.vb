@@ -123,6 +123,20 @@ Partial Public Class frmMain
         End With
     End Function
 
+    ''' <summary>
+    ''' The two 64-byte bootloader pages (and the byte after them) that eraseFlash writes back at 0
+    ''' and &amp;H40.
+    ''' </summary>
+    Private Btldr(&H80) As Byte
+
+    ''' <summary>
+    ''' The bootloader image is not part of these files: it is taken from the start of the hex file
+    ''' last loaded into mem by LoadHexFile.
+    ''' </summary>
+    Private Sub SetEEPROMbtldr()
+        Array.Copy(mem, Btldr, Btldr.Length)
+    End Sub
+
     Public Sub LoadHexFile(ByVal name As String)
         Dim record As String
         Dim filenum As Long
