@@ -83,10 +83,10 @@ Partial Public Class frmMain
 	End Sub
 
 	Private Sub ClearRegisterNames()
-		' Only the first 24 labels (0 to 23) are reset, and RegistersCount is left at 23
-		' afterwards.
-		RegistersCount = 23
+		' Every label is reset, and only the boxes that the product's registers use are shown.
 		For I = 0 To RegistersCount
+			lblArray(I).Visible = I <= DUTRegistersCount
+			txtBoxArray(I).Visible = I <= DUTRegistersCount
 			lblArray(I).Text = ""
 			If I < 16 Then
 				lblArray(I).Text = "0" & I.ToString("X") & "h" & ": "
@@ -98,7 +98,8 @@ Partial Public Class frmMain
 	End Sub
 
 	Private Sub SetupRegistersControls()
-		RegistersCount = 47
+		' One box for each register of the product with the most, XGA (DUTRegistersCount 60).
+		RegistersCount = 60
 		Dim I As Integer
 		Dim LabelLeft As Integer = 0
 		Dim LabelTop As Integer = 8
