@@ -379,7 +379,7 @@ LoadError:
         Loop
 
         lowbyte = RxString.ToCharArray(0, 2)
-        highbyte = RxString.ToCharArray(2, 2)
+        highbyte = RxString.ToCharArray(3, 2)
         x = New String(lowbyte)
         y = New String(highbyte)
 
@@ -437,7 +437,7 @@ LoadError:
                 Dim lowbyte(1), highbyte(1) As Char
                 Dim x, y As String
                 lowbyte = RxString.ToCharArray(0, 2)
-                highbyte = RxString.ToCharArray(2, 2)
+                highbyte = RxString.ToCharArray(3, 2)
                 x = New String(lowbyte)
                 y = New String(highbyte)
                 If x <> "FF" Then
