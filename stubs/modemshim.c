@@ -1,0 +1,34 @@
+/*
+ * Stand-in for the modem lines of a serial port, for the board stand-in's pty.
+ * Loaded with LD_PRELOAD. Mono's SerialPort sets DTR and RTS on Open through the ioctls below; a
+ * pty has no modem lines, so they fail there and Open throws. When the real call fails on a
+ * terminal that has no modem lines, this answers as a port whose lines are all low (TIOCMGET
+ * reports 0) and the others succeed. Every other call, and every real serial port, is left as is.
+ */
+#define _GNU_SOURCE
+#include <dlfcn.h>
+#include <errno.h>
+#include <stdarg.h>
+#include <sys/ioctl.h>
+
+int ioctl(int fd, unsigned long request, ...)
+{
+    static int (*real_ioctl)(int, unsigned long, void *);
+    va_list ap;
+    void *arg;
+    int result;
+
+    va_start(ap, request);
+    arg = va_arg(ap, void *);
+    va_end(ap);
+    if (!real_ioctl)
+        real_ioctl = (int (*)(int, unsigned long, void *))dlsym(RTLD_NEXT, "ioctl");
+    result = real_ioctl(fd, request, arg);
+    if (result == -1 && (errno == ENOTTY || errno == EINVAL) &&
+        (request == TIOCMGET || request == TIOCMSET || request == TIOCMBIS || request == TIOCMBIC)) {
+        if (request == TIOCMGET)
+            *(int *)arg = 0;
+        return 0;
+    }
+    return result;
+}
