@@ -13,11 +13,22 @@ Public Class BoardTests
             Connected.ChoosePort(Harness.BoardPort)
         End If
         Main = Connected
+        Main.Activate()
         If Main.Form.GetDUT() <> "SXGA" Then Main.Click("btnProdSXGA096")
-        ' The board's register bank, as after its start.
+        ' Another form may have set the port's baud rate: reopen it at this form's, and select the
+        ' board's register bank, as after its start.
+        Dim Port As IO.Ports.SerialPort = Main.Field("_SerialPort1")
+        Main.Ui(Sub() Port.Close())
         Main.Send(AscW("O"c))
         Harness.TakeMessages()
     End Sub
+
+    ''' <summary>Empties the first count boxes, clicks the read button and returns what it filled in.</summary>
+    Private Function ReadInto(ByVal boxes As String, ByVal count As Integer, ByVal button As String) As String()
+        Main.SetTexts(boxes, Enumerable.Repeat("", count).ToArray())
+        Main.Click(button)
+        Return Main.Texts(boxes, count - 1)
+    End Function
 
     ''' <summary>The lines the board logs while work runs.</summary>
     Private Shared Function Logged(ByVal work As Action) As String()
@@ -51,9 +62,7 @@ Public Class BoardTests
         Dim Written As String() = Enumerable.Range(0, 48).Select(Function(i) ((i * 7 + 1) Mod 128).ToString("X2")).ToArray()
         Main.SetTexts("txtBoxArray", Written)
         Main.Click("btnWriteRegisters")
-        Main.SetTexts("txtBoxArray", Enumerable.Repeat("", 48).ToArray())
-        Main.Click("btnReadRegisters")
-        Dim Read As String() = Main.Texts("txtBoxArray", 47)
+        Dim Read As String() = ReadInto("txtBoxArray", 48, "btnReadRegisters")
         ' 0 and 23 are not written (bank select, save as default), 20 is the temperature sensor.
         For i As Integer = 1 To 47
             If i <> 20 And i <> 23 Then Assert.Equal(Written(i), Read(i))
@@ -61,5 +70,193 @@ Public Class BoardTests
         Assert.Equal("82", Read(20))
         Assert.Equal(CStr((15 * 7 + 1) Mod 128), Main.Text("txtBRT1"))
         Assert.Equal((16 * 7 + 1) Mod 128, Main.Ui(Function() Main.Control(Of ScrollBar)("scrlBRT2").Value))
+    End Sub
+
+    <Fact>
+    Public Sub WriteRegistersSendsTheGridToTheBoard()
+        Dim Grid As String() = Enumerable.Range(0, 48).Select(Function(i) ((i * 5 + 3) Mod 128).ToString("X2")).ToArray()
+        Main.SetTexts("txtBoxArray", Grid.Select(Function(t) t.ToLower()).ToArray())
+        Dim Log As String() = Logged(Sub() Main.Click("btnWriteRegisters"))
+        For i As Integer = 1 To 47
+            If i <> 23 Then Assert.Contains("write O " & Hex(i) & " = " & Hex((i * 5 + 3) Mod 128), Log)
+        Next
+        Assert.Contains("registers saved as default", Log)
+        Assert.Equal(Grid, Main.Texts("txtBoxArray", 47))
+    End Sub
+
+    <Fact>
+    Public Sub ReadBrightnessFillsBarsAndBoxes()
+        Main.SetTexts("txtBoxArray", Enumerable.Range(0, 48).Select(Function(i) If(i = 15, "2A", If(i = 16, "15", "00"))).ToArray())
+        Main.Click("btnWriteRegisters")
+        Assert.Equal({"2A", "15"}, ReadInto("txtBoxArray", 48, "btnReadBRT").Skip(15).Take(2))
+        Assert.Equal({42, 21}, Main.Ui(Function() {Main.Control(Of ScrollBar)("scrlBRT1").Value, Main.Control(Of ScrollBar)("scrlBRT2").Value}))
+        Assert.Equal({"42", "21"}, {Main.Text("txtBRT1"), Main.Text("txtBRT2")})
+    End Sub
+
+    <Fact>
+    Public Sub BrightnessBarsWriteTheirRegisterAndReadItBack()
+        Dim Log As String() = Logged(Sub()
+                                         Main.Scroll("scrlBRT1", 200)
+                                         Main.Scroll("scrlBRT2", 100)
+                                     End Sub)
+        Assert.Contains("write O F = C8", Log)
+        Assert.Contains("write O 10 = 64", Log)
+        Assert.Equal({"C8", "64"}, Main.Texts("txtBoxArray", 16).Skip(15))
+        Assert.Equal({"200", "100"}, {Main.Text("txtBRT1"), Main.Text("txtBRT2")})
+    End Sub
+
+    <Fact>
+    Public Sub WriteGammaSendsTheNineValuesAndReadGammaReadsThemBack()
+        Dim Gamma As String() = {"1000", "900", "800", "700", "600", "500", "400", "300", "1"}
+        Main.SetTexts("txtBoxGammaArray", Gamma)
+        Dim Log As String() = Logged(Sub() Main.Click("btnGammaWrite"))
+        For i As Integer = 0 To 8
+            Assert.Contains("write gamma " & i & " = " & Gamma(i), Log)
+        Next
+        Assert.Equal("gamma latched", Log.Last())
+        Assert.Equal(Gamma, ReadInto("txtBoxGammaArray", 9, "btnGammaRead"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateLutSendsTheLinearFlag()
+        Assert.Contains("update LUT, linear 0", Logged(Sub() Main.Click("btnUpdateLUT")))
+        Main.Click("Linearbtn")
+        Try
+            Assert.Contains("update LUT, linear 1", Logged(Sub() Main.Click("btnUpdateLUT")))
+        Finally
+            Main.Click("Linearbtn")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SetSystemGammaSendsItInHundredthsThenUpdatesTheLut()
+        Main.SetText("txtSystemGamma", "2.2")
+        Dim Log As String() = Logged(Sub() Main.Click("btnSetSystemGamma"))
+        Assert.Equal({"system gamma 220", "update LUT, linear 0"}, Log)
+    End Sub
+
+    <Fact>
+    Public Sub WriteFpgaWritesForWuxgaAndNothingForSxgaThenReadFpgaReadsThem()
+        Dim Fpga As String() = {"11", "22", "33", "44", "55", "66"}
+        Main.SetTexts("txtBoxFPGAArray", Fpga)
+        Assert.Empty(Logged(Sub() Main.Click("btnFPGAWrite")))
+        Main.Click("btnProdWUXGA")
+        Main.SetTexts("txtBoxFPGAArray", Fpga)
+        Dim Log As String() = Logged(Sub() Main.Click("btnFPGAWrite"))
+        For i As Integer = 0 To 5
+            Assert.Contains("frame H O " & i & " d " & Fpga(i) & " 0 -> " & Fpga(i) & " 0", Log)
+        Next
+        Main.Click("btnProdSXGA096")
+        Assert.Equal(Fpga, ReadInto("txtBoxFPGAArray", 6, "btnFPGARead"))
+    End Sub
+
+    <Fact>
+    Public Sub ReadVgnReadsTheEightChannels()
+        Main.Click("btnVGNRead")
+        Assert.Equal({"256", "273", "290", "307", "324", "341", "358", "375"}, Main.Texts("txtBoxVGNArray", 7))
+    End Sub
+
+    <Fact>
+    Public Sub EepromWriteRefusesASerialThatIsNot5LongThenWriteAndReadGiveBackSerialLotWaferAndRegisters()
+        Main.SetText("txtNumSerial", "AB12")
+        Dim Refused As String() = Logged(Sub() Main.Click("btnEEPROMWrite"))
+        Assert.Equal("Serial Number NOT 5 characters long. " & vbCrLf, Main.Text("txtSoftMesg"))
+        Assert.DoesNotContain(Refused, Function(l) l.StartsWith("write"))
+        Dim Registers As String() = Enumerable.Range(0, 24).Select(Function(i) (i * 9 + 2).ToString("X2")).ToArray()
+        Main.SetTexts("txtBoxArray", Registers)
+        Main.SetText("txtNumSerial", "ab123")
+        Main.SetText("txtNumLot", "E12345")
+        Main.SetText("txtNumWafer", "W042")
+        Main.Click("btnEEPROMWrite")
+        Main.SetTexts("txtBoxArray", Enumerable.Repeat("", 24).ToArray())
+        Main.SetText("Msgs", "")
+        Main.Click("btnReadEEPROM")
+        Assert.Equal({"AB123", "E12345", "W042"}, {Main.Text("txtNumSerial"), Main.Text("txtNumLot"), Main.Text("txtNumWafer")})
+        Assert.Equal(Registers, Main.Texts("txtBoxArray", 23))
+        Assert.Contains("0  SN: A", Main.Text("Msgs"))
+        Assert.Contains("20 : IDRF , " & Registers(15), Main.Text("Msgs"))
+    End Sub
+
+    <Fact>
+    Public Sub ReadTemperatureUsesTheSensorRegister()
+        Main.Click("cmdReadBtn")
+        Assert.Equal("11.37", Main.Text("txtCurrentTemp"))
+    End Sub
+
+    <Fact>
+    Public Sub CalibrateWritesTheOffsetToRegister18()
+        Main.SetText("txtCalibrationTemperature", "25")
+        Dim Log As String() = Logged(Sub() Main.Click("CalibrateBtn"))
+        ' 1.82 x 25 + 109 - 82h (130) = 24.5, rounded to 24.
+        Assert.Contains("write O 12 = 18", Log)
+        Assert.Equal("18", Main.Texts("txtBoxArray", 18)(18))
+        Assert.Equal("11.37", Main.Text("txtCurrentTemp"))
+        Assert.Equal("Temperature Sensor Calibration Complete." & vbNewLine, Main.Text("txtSoftMesg"))
+    End Sub
+
+    <Fact>
+    Public Sub VariantFiveCalibratesAndReadsWithItsOwnFormula()
+        ' Register 0 holds the board's variant; the program never writes it.
+        Main.Send(AscW("H"c), 0, AscW("J"c), 5, AscW("W"c))
+        Try
+            Main.SetText("txtCalibrationTemperature", "25")
+            Dim Log As String() = Logged(Sub() Main.Click("CalibrateBtn"))
+            ' 1.82 x 25 + 227 - 130 = 142.5, rounded to 142 (8Eh).
+            Assert.Contains("write O 12 = 8E", Log)
+            Assert.Equal("98.8", Main.Text("txtCurrentTemp"))
+            Main.SetText("txtCurrentTemp", "")
+            Main.Click("cmdReadBtn")
+            Assert.Equal("98.8", Main.Text("txtCurrentTemp"))
+        Finally
+            Main.Send(AscW("O"c), AscW("H"c), 0, AscW("J"c), 0, AscW("W"c))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReadA2dShowsTheTwoByteValue()
+        Main.Click("A2DReadbtn")
+        Assert.Equal("300", Main.Text("A2Ddata"))
+    End Sub
+
+    <Fact>
+    Public Sub TestI2cListsTheAddressesThatAnswer()
+        Main.SetText("txtSoftMesg", "")
+        Main.Click("TestI2C")
+        Assert.Equal("ADDRESS:  A0:160 DATA1:  50 DATA2:  01" & vbNewLine & "ADDRESS:  A8:168 DATA1:  51 DATA2:  02" & vbNewLine, Main.Text("txtSoftMesg"))
+    End Sub
+
+    <Fact>
+    Public Sub ProgramSendsTheHexFilesPagesFromC0OnAndSkipsErasedOnes()
+        Dim HexFile As String = Path.GetTempFileName() & ".hex"
+        File.WriteAllLines(HexFile, {":0400100001020304E2", ":0400C000DEADBEEFC8", ":02021000AA5541", ":00000001FF"})
+        Dim Dialog As OpenFileDialog = Main.Field("_OpenFileDialog1")
+        Main.Ui(Sub() Dialog.FileName = HexFile)
+        Main.SetText("Msgs", "")
+        Dim Log As String() = Logged(Sub() Main.Click("Program"))
+        File.Delete(HexFile)
+        Assert.Contains("bootloader connect", Log)
+        Assert.Equal({"page C0 written", "page 200 written"}, Log.Where(Function(l) l.StartsWith("page")))
+        Assert.Equal("Loading NEW code at Address: 000200" & vbCrLf & "   Write OK Finished." & vbNewLine, Main.Text("Msgs"))
+        Assert.Equal("38400", Main.Text("txtCurrentBaudRate"))
+    End Sub
+
+    <Fact>
+    Public Sub ReadWithoutAnswersGivesFFAndStopsWithAMessage()
+        Dim Silent As Process = Process.Start("socat", "pty,link=/dev/ttyUSB8,rawer,echo=0 EXEC:""sleep 120""")
+        Try
+            For i As Integer = 1 To 50
+                If File.Exists("/dev/ttyUSB8") Then Exit For
+                Thread.Sleep(100)
+            Next
+            Dim Unplugged As New Harness()
+            Unplugged.ChoosePort("/dev/ttyUSB8")
+            Unplugged.SetTexts("txtBoxArray", Enumerable.Repeat("5A", 48).ToArray())
+            Harness.TakeMessages()
+            Unplugged.Click("btnReadRegisters")
+            Assert.Equal({"Serial communication or device Issue, Confirm a good device is plugged in, then Check cables"}, Harness.TakeMessages())
+            Assert.Equal({"FF", "FF", "FF", "5A"}, Unplugged.Texts("txtBoxArray", 3))
+        Finally
+            Silent.Kill()
+        End Try
     End Sub
 End Class

@@ -17,10 +17,25 @@ Public Class Harness
             If UiForm Is Nothing Then StartUiThread()
         End SyncLock
         Form = UiForm.Invoke(Function()
+                                 HideOthers(Nothing)
                                  Dim Loaded As New frmMain()
                                  Loaded.Show()
                                  Return Loaded
                              End Function)
+    End Sub
+
+    ''' <summary>Shows this form alone, as the program has one window (closing one would end the tests).</summary>
+    Public Sub Activate()
+        Ui(Sub()
+               HideOthers(Form)
+               Form.Show()
+           End Sub)
+    End Sub
+
+    Private Shared Sub HideOthers(ByVal shown As Form)
+        For Each Other As frmMain In Application.OpenForms.OfType(Of frmMain).ToArray()
+            If Other IsNot shown Then Other.Hide()
+        Next
     End Sub
 
     Private Shared Sub StartUiThread()
