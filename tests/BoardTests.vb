@@ -257,6 +257,7 @@ Public Class BoardTests
             Assert.Equal({"FF", "FF", "FF", "5A"}, Unplugged.Texts("txtBoxArray", 3))
         Finally
             Silent.Kill()
+            File.Delete("/dev/ttyUSB8")
         End Try
     End Sub
 End Class
