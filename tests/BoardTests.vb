@@ -17,8 +17,7 @@ Public Class BoardTests
         If Main.Form.GetDUT() <> "SXGA" Then Main.Click("btnProdSXGA096")
         ' Another form may have set the port's baud rate: reopen it at this form's, and select the
         ' board's register bank, as after its start.
-        Dim Port As IO.Ports.SerialPort = Main.Field("_SerialPort1")
-        Main.Ui(Sub() Port.Close())
+        Main.ClosePort()
         Main.Send(AscW("O"c))
         Harness.TakeMessages()
     End Sub
@@ -40,15 +39,24 @@ Public Class BoardTests
 
     <Fact>
     Public Sub ChoosingThePortOpensItAt38400ForSxgaAnd9600ForOtherProducts()
+        ' Both forms close their ports at the end: an open one would take the board's replies.
         Dim Sxga As New Harness()
-        Sxga.ChoosePort(Harness.BoardPort)
-        Assert.Equal(Harness.BoardPort, Sxga.Text("txtCurrentComPort"))
-        Assert.Equal("38400", Sxga.Text("txtCurrentBaudRate"))
-        Assert.True(Sxga.Ui(Function() Sxga.Control(Of Button)("btnReadRegisters").Enabled))
+        Try
+            Sxga.ChoosePort(Harness.BoardPort)
+            Assert.Equal(Harness.BoardPort, Sxga.Text("txtCurrentComPort"))
+            Assert.Equal("38400", Sxga.Text("txtCurrentBaudRate"))
+            Assert.True(Sxga.Ui(Function() Sxga.Control(Of Button)("btnReadRegisters").Enabled))
+        Finally
+            Sxga.ClosePort()
+        End Try
         Dim Wuxga As New Harness()
-        Wuxga.Click("btnProdWUXGA")
-        Wuxga.ChoosePort(Harness.BoardPort)
-        Assert.Equal("9600", Wuxga.Text("txtCurrentBaudRate"))
+        Try
+            Wuxga.Click("btnProdWUXGA")
+            Wuxga.ChoosePort(Harness.BoardPort)
+            Assert.Equal("9600", Wuxga.Text("txtCurrentBaudRate"))
+        Finally
+            Wuxga.ClosePort()
+        End Try
     End Sub
 
     <Fact>
@@ -255,6 +263,7 @@ Public Class BoardTests
             Unplugged.Click("btnReadRegisters")
             Assert.Equal({"Serial communication or device Issue, Confirm a good device is plugged in, then Check cables"}, Harness.TakeMessages())
             Assert.Equal({"FF", "FF", "FF", "5A"}, Unplugged.Texts("txtBoxArray", 3))
+            Unplugged.ClosePort()
         Finally
             Silent.Kill()
             File.Delete("/dev/ttyUSB8")

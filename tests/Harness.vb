@@ -34,6 +34,8 @@ Public Class Harness
 
     Private Shared Sub HideOthers(ByVal shown As Form)
         For Each Other As frmMain In Application.OpenForms.OfType(Of frmMain).ToArray()
+            ' A hidden form's 100 ms timer would still run its DoEvents inside every wait of the shown one.
+            DirectCast(GetType(frmMain).GetField("_tmr100ms", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Other), Windows.Forms.Timer).Enabled = Other Is shown
             If Other IsNot shown Then Other.Hide()
         Next
     End Sub
@@ -128,6 +130,12 @@ Public Class Harness
     ''' <summary>Chooses a port in "Avail Comm Ports", as the user does.</summary>
     Public Sub ChoosePort(ByVal port As String)
         Ui(Sub() Control(Of ComboBox)("cmbPort").SelectedItem = port)
+    End Sub
+
+    ''' <summary>Closes the form's port, so that it reads no more of the board's replies.</summary>
+    Public Sub ClosePort()
+        Dim Port As IO.Ports.SerialPort = Field("_SerialPort1")
+        Ui(Sub() Port.Close())
     End Sub
 
     ''' <summary>Sends bytes to the board straight through the form's port, to set the board's state up.</summary>

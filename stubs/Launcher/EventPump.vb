@@ -22,7 +22,8 @@ Public Module EventPump
             Try
                 For Each OpenForm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                     For Each Field As FieldInfo In OpenForm.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-                        Dim Port As SerialPort = TryCast(Field.GetValue(OpenForm), SerialPort)
+                        If Field.FieldType IsNot GetType(SerialPort) Then Continue For
+                        Dim Port As SerialPort = Field.GetValue(OpenForm)
                         If Port IsNot Nothing AndAlso Port.IsOpen AndAlso Port.BytesToRead > 0 Then
                             RaiseDataReceived.Invoke(Port, {CharsReceived})
                         End If
