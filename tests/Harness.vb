@@ -16,12 +16,12 @@ Public Class Harness
         SyncLock Messages
             If UiForm Is Nothing Then StartUiThread()
         End SyncLock
-        Form = UiForm.Invoke(Function()
-                                 HideOthers(Nothing)
-                                 Dim Loaded As New frmMain()
-                                 Loaded.Show()
-                                 Return Loaded
-                             End Function)
+        Form = OnUi(UiForm, Function()
+                                HideOthers(Nothing)
+                                Dim Loaded As New frmMain()
+                                Loaded.Show()
+                                Return Loaded
+                            End Function)
     End Sub
 
     ''' <summary>Shows this form alone, as the program has one window (closing one would end the tests).</summary>
@@ -85,11 +85,23 @@ Public Class Harness
 
     ''' <summary>Runs work on the form's thread and returns when it is done.</summary>
     Public Sub Ui(ByVal work As Action)
-        Form.Invoke(work)
+        OnUi(Form, work)
     End Sub
 
     Public Function Ui(Of T)(ByVal work As Func(Of T)) As T
-        Return Form.Invoke(work)
+        Return OnUi(Form, work)
+    End Function
+
+    ''' <summary>
+    ''' Invokes work on the UI thread. Some of the program's waits have no time limit: one that gets
+    ''' no reply fails its test after two minutes instead of holding up the whole run.
+    ''' </summary>
+    Private Shared Function OnUi(ByVal target As Control, ByVal work As [Delegate]) As Object
+        Dim Pending As IAsyncResult = target.BeginInvoke(work)
+        If Not Pending.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(2)) Then
+            Throw New TimeoutException("The form's thread is still busy after two minutes.")
+        End If
+        Return target.EndInvoke(Pending)
     End Function
 
     Public Function Field(ByVal name As String) As Object
@@ -158,7 +170,11 @@ Public Class Harness
     ''' <summary>Raises the button's Click event, as a click does, on the form's thread.</summary>
     Public Sub Click(ByVal name As String)
         Dim Button As Control = Control(Of Control)(name)
-        Ui(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Button, {EventArgs.Empty}))
+        Ui(Sub()
+               ' A user clicks a form that has finished painting.
+               Application.DoEvents()
+               GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Button, {EventArgs.Empty})
+           End Sub)
     End Sub
 
     ''' <summary>Moves a scroll bar to value and releases its thumb there.</summary>
