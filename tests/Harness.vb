@@ -35,7 +35,7 @@ Public Class Harness
     Private Shared Sub HideOthers(ByVal shown As Form)
         For Each Other As frmMain In Application.OpenForms.OfType(Of frmMain).ToArray()
             ' A hidden form's 100 ms timer would still run its DoEvents inside every wait of the shown one.
-            DirectCast(GetType(frmMain).GetField("_tmr100ms", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Other), Windows.Forms.Timer).Enabled = Other Is shown
+            Timer100ms(Other).Enabled = Other Is shown
             If Other IsNot shown Then Other.Hide()
         Next
     End Sub
@@ -93,15 +93,35 @@ Public Class Harness
     End Function
 
     ''' <summary>
-    ''' Invokes work on the UI thread. Some of the program's waits have no time limit: one that gets
-    ''' no reply fails its test after two minutes instead of holding up the whole run.
+    ''' Invokes work on the UI thread, as from its message loop. Mono also runs a queued call inside
+    ''' the DoEvents of tmr100ms's Tick, and it does not tick a timer again while its Tick runs: a job
+    ''' started there would wait without its time limit, so such a call is queued again. A job still
+    ''' busy after two minutes (one of the program's waits with no limit got no reply) fails its test
+    ''' instead of holding up the whole run.
     ''' </summary>
     Private Shared Function OnUi(ByVal target As Control, ByVal work As [Delegate]) As Object
-        Dim Pending As IAsyncResult = target.BeginInvoke(work)
-        If Not Pending.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(2)) Then
-            Throw New TimeoutException("The form's thread is still busy after two minutes.")
-        End If
-        Return target.EndInvoke(Pending)
+        Dim Result As Object() = Nothing
+        Do
+            Dim Pending As IAsyncResult = target.BeginInvoke(New Func(Of Object())(Function() If(Ticking(), Nothing, {work.DynamicInvoke()})))
+            If Not Pending.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(2)) Then
+                Throw New TimeoutException("The form's thread is still busy after two minutes.")
+            End If
+            Try
+                Result = target.EndInvoke(Pending)
+            Catch ex As TargetInvocationException
+                Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            End Try
+        Loop While Result Is Nothing
+        Return Result(0)
+    End Function
+
+    Private Shared Function Ticking() As Boolean
+        Dim Busy As FieldInfo = GetType(Windows.Forms.Timer).GetField("Busy", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return Application.OpenForms.OfType(Of frmMain).Any(Function(f) Busy.GetValue(Timer100ms(f)))
+    End Function
+
+    Private Shared Function Timer100ms(ByVal form As frmMain) As Windows.Forms.Timer
+        Return GetType(frmMain).GetField("_tmr100ms", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
     End Function
 
     Public Function Field(ByVal name As String) As Object
