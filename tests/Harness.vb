@@ -115,13 +115,15 @@ Public Class Harness
         Return Result(0)
     End Function
 
+    Private Shared ReadOnly TimerBusy As FieldInfo = GetType(Windows.Forms.Timer).GetField("Busy", BindingFlags.NonPublic Or BindingFlags.Instance)
+    Private Shared ReadOnly Tmr100msField As FieldInfo = GetType(frmMain).GetField("_tmr100ms", BindingFlags.NonPublic Or BindingFlags.Instance)
+
     Private Shared Function Ticking() As Boolean
-        Dim Busy As FieldInfo = GetType(Windows.Forms.Timer).GetField("Busy", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Return Application.OpenForms.OfType(Of frmMain).Any(Function(f) Busy.GetValue(Timer100ms(f)))
+        Return Application.OpenForms.OfType(Of frmMain).Any(Function(f) TimerBusy.GetValue(Timer100ms(f)))
     End Function
 
     Private Shared Function Timer100ms(ByVal form As frmMain) As Windows.Forms.Timer
-        Return GetType(frmMain).GetField("_tmr100ms", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
+        Return Tmr100msField.GetValue(form)
     End Function
 
     Public Function Field(ByVal name As String) As Object
