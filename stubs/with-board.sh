@@ -1,8 +1,8 @@
 #!/usr/bin/env bash
 # Runs a command with the board stand-in on a pty: builds the modem-line shim, the stand-in and the
 # launcher (which builds the program), starts Xvfb when there is no display, and joins the stand-in
-# (Board.exe) to a pty linked as $BOARD_PORT with socat. The command runs with the shim preloaded and
-# MONO_IOMAP=all; the stand-in's log of the commands it carried out is written to $BOARD_LOG.
+# (Board.exe) to a pty linked as $BOARD_PORT with socat. The command runs with the shim preloaded,
+# MONO_IOMAP=all and the fonts of fonts.conf; the stand-in's log of the commands it carried out is written to $BOARD_LOG.
 # Usage: bash stubs/with-board.sh COMMAND [ARGS...]
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
@@ -22,5 +22,5 @@ fi
 socat pty,link="$BOARD_PORT",rawer,echo=0 EXEC:"mono $here/Board/bin/Debug/net48/Board.exe $BOARD_PORT" 2>"$BOARD_LOG" &
 pids+=($!)
 for _ in $(seq 50); do [ -e "$BOARD_PORT" ] && grep -q "board ready" "$BOARD_LOG" && break; sleep 0.2; done
-export LD_PRELOAD="$here/bin/modemshim.so" MONO_IOMAP=all
+export LD_PRELOAD="$here/bin/modemshim.so" MONO_IOMAP=all FONTCONFIG_FILE="$here/fonts.conf"
 "$@"
