@@ -138,7 +138,7 @@ Partial Public Class frmMain
         ' serial exchange ends. The flag drops that event instead of nesting a second exchange.
         If AccessingSerialPort = True Then Exit Sub ' This is to stop the application from hanging
         If IsProductSelected() = False Then Exit Sub
-        Dim RegVal As Integer = scrlBRT2.Value
+        Dim RegVal As Integer = e.NewValue
         AccessingSerialPort = True ' This is to stop the application from hanging
         Select Case DUT
             Case "REV2"
@@ -181,7 +181,7 @@ Partial Public Class frmMain
         If e.Type = System.Windows.Forms.ScrollEventType.ThumbTrack Then Exit Sub
         If AccessingSerialPort = True Then Exit Sub ' This is to stop the application from hanging
         If IsProductSelected() = False Then Exit Sub
-        Dim RegVal As Integer = scrlBRT1.Value
+        Dim RegVal As Integer = e.NewValue
         AccessingSerialPort = True ' This is to stop the application from hanging
         Select Case DUT
             Case "REV2"

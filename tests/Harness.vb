@@ -199,12 +199,12 @@ Public Class Harness
            End Sub)
     End Sub
 
-    ''' <summary>Moves a scroll bar to value and releases its thumb there.</summary>
+    ''' <summary>Moves a scroll bar to value as the bar does: Scroll with the new value first, then Value.</summary>
     Public Sub Scroll(ByVal name As String, ByVal value As Integer)
         Dim Bar As ScrollBar = Control(Of ScrollBar)(name)
         Ui(Sub()
-               Bar.Value = value
                GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Bar, {New ScrollEventArgs(ScrollEventType.ThumbPosition, value)})
+               Bar.Value = value
            End Sub)
     End Sub
 End Class
