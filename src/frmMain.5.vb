@@ -419,6 +419,7 @@ Partial Public Class frmMain
         SerialTransmissionFlag = 1
         ExpectedByteCount = 3
         Dim TXData(2) As Byte
+        If SerialPort1.IsOpen = 0 Then SerialPort1.Open()
         ' Addresses 0 and 23 never write the data byte. Address 0 sends only 'O' (active bank) and
         ' address 23 sends only 'M' (save as default), so data is ignored for both.
         If RegAddr = 0 Then

@@ -103,6 +103,8 @@ Public Class BoardTests
 
     <Fact>
     Public Sub BrightnessBarsWriteTheirRegisterAndReadItBack()
+        ' As after choosing the port, which leaves it closed.
+        Main.ClosePort()
         Dim Log As String() = Logged(Sub()
                                          Main.Scroll("scrlBRT1", 200)
                                          Main.Scroll("scrlBRT2", 100)
