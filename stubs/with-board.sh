@@ -2,7 +2,8 @@
 # Runs a command with the board stand-in on a pty: builds the modem-line shim, the stand-in and the
 # launcher (which builds the program), starts Xvfb when there is no display, and joins the stand-in
 # (Board.exe) to a pty linked as $BOARD_PORT with socat. The command runs with the shim preloaded,
-# MONO_IOMAP=all and the fonts of fonts.conf; the stand-in's log of the commands it carried out is written to $BOARD_LOG.
+# MONO_IOMAP=all and the fonts of fonts.conf; the stand-in's log of the commands it carried out is
+# written to $BOARD_LOG.
 # Usage: bash stubs/with-board.sh COMMAND [ARGS...]
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
