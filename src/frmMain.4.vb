@@ -733,9 +733,13 @@ Partial Public Class frmMain
             SerialPort1.Open()
         End If
 
-        ' The gamma is sent in hundredths, so 2.2 becomes 220. Buffer(1) is a Byte, so the text
-        ' must lie between 0 and 2.55 or the assignment throws.
+        ' The gamma is sent in hundredths, so 2.2 becomes 220. Buffer(1) is a Byte, so a text
+        ' outside 0 to 2.55 is not sent.
         GammaValue = Val(txtSystemGamma.Text) * 100
+        If GammaValue > 255 Or GammaValue < 0 Then
+            SerialTransmissionFlag = False
+            Exit Sub
+        End If
         Dim Buffer() As Byte = New Byte(2) {}
         Buffer(0) = &H6E
         Buffer(1) = GammaValue

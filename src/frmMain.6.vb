@@ -379,15 +379,15 @@ Partial Public Class frmMain
         Dim Filepath As String = ""
         Filepath = Application.StartupPath & "\" & DUT & ".txt"
         Dim allData As String = ""
-        ' The text of txtSoftMesg is written first, ahead of the 48 register values, each ended by
-        ' CRLF.
-        allData = txtSoftMesg.Text
+        ' The 48 register values come first, each ended by CRLF, so that loading reads them from
+        ' the first line; the text of txtSoftMesg follows them.
+        allData = ""
         For i = 0 To 47
             allData = allData & txtBoxArray(i).Text & ControlChars.NewLine
             System.Threading.Thread.Sleep(1)
             System.Windows.Forms.Application.DoEvents()
         Next i
-        SaveDefaultsFile(Filepath, allData)
+        SaveDefaultsFile(Filepath, allData & txtSoftMesg.Text)
     End Sub
     Private Sub cmbPort_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPort.SelectedIndexChanged
         ' The baud rate is picked from DUT when the port is chosen, so the product has to be

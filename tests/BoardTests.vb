@@ -140,6 +140,9 @@ Public Class BoardTests
 
     <Fact>
     Public Sub SetSystemGammaSendsItInHundredthsThenUpdatesTheLut()
+        ' A gamma that one byte cannot hold is not sent, and does not block the next.
+        Main.SetText("txtSystemGamma", "3")
+        Assert.Equal({"update LUT, linear 0"}, Logged(Sub() Main.Click("btnSetSystemGamma")))
         Main.SetText("txtSystemGamma", "2.2")
         Dim Log As String() = Logged(Sub() Main.Click("btnSetSystemGamma"))
         Assert.Equal({"system gamma 220", "update LUT, linear 0"}, Log)

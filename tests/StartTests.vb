@@ -54,7 +54,8 @@ Public Class StartTests
         Dim Main As New Harness()
         Try
             Dim Stored As String() = Enumerable.Range(0, 48).Select(Function(i) Hex(i + 16)).ToArray()
-            Main.SetText("txtSoftMesg", "")
+            ' What the message box holds is stored too, but it does not shift the registers.
+            Main.SetText("txtSoftMesg", "Bench 2" & vbCrLf & "Calibrated")
             Main.SetTexts("txtBoxArray", Stored)
             Harness.TakeMessages()
             Main.Click("btnWriteFile")
