@@ -415,7 +415,7 @@ Partial Public Class frmMain
 			Application.DoEvents()
 
 			dat(0) = Asc("8")
-			dat(1) = CInt(I / &H100)
+			dat(1) = I \ &H100
 			SerialPort1.Write(dat, 0, 2)
 			Sleep(10)
 			Application.DoEvents()
@@ -487,7 +487,7 @@ Partial Public Class frmMain
 			Application.DoEvents()
 
 			dat(0) = Asc("9")
-			dat(1) = RegAddr / &H100
+			dat(1) = RegAddr \ &H100
 			SerialPort1.Write(dat, 0, 2)
 			Sleep(10)
 			Application.DoEvents()
@@ -510,7 +510,7 @@ Partial Public Class frmMain
 		tempchararray = RxString.ToCharArray(0, 2)
 		temp = New String(tempchararray)
 
-		ByteReadBack = Val(temp)
+		ByteReadBack = Hex2Dec(temp)
 		SerialTransmissionFlag = False
 		Return ByteReadBack
 	End Function

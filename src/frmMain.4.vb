@@ -832,7 +832,7 @@ Partial Public Class frmMain
         System.Threading.Thread.Sleep(10)
 
         Buffer(0) = &H39
-        Buffer(1) = RegAddr / 256
+        Buffer(1) = RegAddr \ 256
         SerialPort1.Write(Buffer, 0, 2)
 
         System.Threading.Thread.Sleep(30)
