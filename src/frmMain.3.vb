@@ -114,9 +114,9 @@ Partial Public Class frmMain
             Thread.Sleep(60)
 
             Command(0) = &H4A    'Select Data to be written
-            ' Lot characters 1 to 6 go to addresses 29 to 34 (i - 28). txtNumLot needs at least
-            ' six characters, and any beyond six are not sent.
-            Command(1) = Asc(Mid(txtNumLot.Text, i - 28, 1))
+            ' Lot characters 1 to 6 go to addresses 29 to 34 (i - 28). A shorter lot is padded with
+            ' spaces, and any characters beyond six are not sent.
+            Command(1) = Asc(Mid(txtNumLot.Text, i - 28, 1) & " ")
             SerialPort1.Write(Command, 0, 2)
             Thread.Sleep(60)
             Application.DoEvents()
@@ -140,9 +140,9 @@ Partial Public Class frmMain
             Thread.Sleep(60)
 
             Command(0) = &H4A    'Select Data to be written
-            ' Wafer characters 1 to 4 go to addresses 35 to 38. txtNumWafer needs at least four
-            ' characters.
-            Command(1) = Asc(Mid(txtNumWafer.Text, i - 34, 1))
+            ' Wafer characters 1 to 4 go to addresses 35 to 38; a shorter wafer is padded with
+            ' spaces.
+            Command(1) = Asc(Mid(txtNumWafer.Text, i - 34, 1) & " ")
             SerialPort1.Write(Command, 0, 2)
             Thread.Sleep(60)
             Application.DoEvents()
@@ -204,8 +204,8 @@ Partial Public Class frmMain
 
         'GAMMA Values
         Counter2 = 0
-        ' Nine passes at addresses 117, 119 … 133. Counter2 runs 0 to 8, so the last pass reuses
-        ' gamma box 0, since 8 Mod 8 = 0. Both bytes of a pass select the same address i.
+        ' Nine passes at addresses 117, 119 … 133, one for each gamma box 0 to 8 (Counter2). The
+        ' high byte goes to address i and the low byte to i + 1.
         For i = 117 To 134 Step 2
 
             Command(0) = &H48    'Select Address to be written
@@ -218,7 +218,7 @@ Partial Public Class frmMain
             ' Gamma boxes are read as decimal with Val, not as hex. Fix drops the fraction of the
             ' floating division: 1000 / 256 = 3.906 gives high byte 3. A value of 65536 or more
             ' gives a high byte above 255, and the Byte assignment overflows.
-            Command(1) = Fix(Val(txtBoxGammaArray(Counter2 Mod 8).Text) / 256)
+            Command(1) = Fix(Val(txtBoxGammaArray(Counter2).Text) / 256)
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -229,14 +229,14 @@ Partial Public Class frmMain
             Thread.Sleep(60)
 
             Command(0) = &H48    'Select Address to be written
-            Command(1) = i
+            Command(1) = i + 1
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(10)
 
             Command(0) = &H4A    'Select Data to be written
             ' Low byte of the same value: 1000 Mod 256 = 232, and 3 * 256 + 232 = 1000.
-            Command(1) = Fix(Val(txtBoxGammaArray(Counter2 Mod 8).Text) Mod 256)
+            Command(1) = Fix(Val(txtBoxGammaArray(Counter2).Text) Mod 256)
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -262,8 +262,8 @@ Partial Public Class frmMain
         Thread.Sleep(60)
 
         Command(0) = &H4A    'Select Data to be written
-        ' Asc keeps only the code of the first character: month 7 is sent as &H37.
-        Command(1) = Asc(CStr(Month(Today)))
+        ' The month is sent as its number: December is 12.
+        Command(1) = Month(Today)
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
@@ -281,7 +281,7 @@ Partial Public Class frmMain
         Application.DoEvents()
 
         Command(0) = &H4A    'Select Data to be written
-        Command(1) = Asc(CStr(Microsoft.VisualBasic.Day(Today)))
+        Command(1) = Microsoft.VisualBasic.Day(Today)
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
@@ -299,7 +299,7 @@ Partial Public Class frmMain
         Application.DoEvents()
 
         Command(0) = &H4A    'Select Data to be written
-        Command(1) = Asc(Microsoft.VisualBasic.Left(CStr(Microsoft.VisualBasic.Year(Today)), 2))
+        Command(1) = CInt(Microsoft.VisualBasic.Left(CStr(Microsoft.VisualBasic.Year(Today)), 2))
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
@@ -317,7 +317,7 @@ Partial Public Class frmMain
         Application.DoEvents()
 
         Command(0) = &H4A    'Select Data to be written
-        Command(1) = Asc(Microsoft.VisualBasic.Right(CStr(Microsoft.VisualBasic.Year(Today)), 2))
+        Command(1) = CInt(Microsoft.VisualBasic.Right(CStr(Microsoft.VisualBasic.Year(Today)), 2))
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
@@ -334,8 +334,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Same address layout as EEPROMWrite, with these differences: it sends &amp;H4F before
     ''' &amp;H4D, sends &amp;H65 once, ends every byte with &amp;H38, does not discard the port
-    ''' buffers and does not check the serial number length, so txtNumSerial needs at least five
-    ''' characters.
+    ''' buffers and does not check the serial number length: a shorter one is padded with spaces.
     ''' </summary>
     Private Sub EEPROMWriteFlex()
         Dim i As Byte, cont As Byte
@@ -381,16 +380,13 @@ Partial Public Class frmMain
         'Serial Number =======================================================================
         For i = 0 To 4
             Command(0) = &H48    'Select Address to be written
-            ' The address byte is the character code of the first decimal digit of i, not i
-            ' itself: 3 goes out as &H33 and 29 as &H32. Every address in this Sub is sent in this
-            ' Asc(CStr(...)) form.
-            Command(1) = Asc(CStr(i))
+            Command(1) = i
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(30)
 
             Command(0) = &H4A    'Select Data to be written
-            Command(1) = Asc(Mid(txtNumSerial.Text, i + 1, 1))
+            Command(1) = Asc(Mid(txtNumSerial.Text, i + 1, 1) & " ")
             SerialPort1.Write(Command, 0, 2)
             Thread.Sleep(30)
             Application.DoEvents()
@@ -408,7 +404,7 @@ Partial Public Class frmMain
         'Registers Values ===================================================================
         For i = 5 To 28 'Cycle from 5 to 29 ( 0 to 5 Serial #,  6 Start EEPROM + Registers size(23) 29 to 35 LOT # 35 to 38 Wafer #)
             Command(0) = &H48    'Select Address to be written
-            Command(1) = Asc(CStr(i))
+            Command(1) = i
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -432,13 +428,13 @@ Partial Public Class frmMain
         'LOT Number ======================================================================
         For i = 29 To 34 'Cycle from 29 to 35 ( 0 to 5 Serial # 6 Start EEPROM)
             Command(0) = &H48    'Select Address to be written
-            Command(1) = Asc(CStr(i))
+            Command(1) = i
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
 
             Command(0) = &H4A    'Select Data to be written
-            Command(1) = Asc(Mid(txtNumLot.Text, i - 28, 1))
+            Command(1) = Asc(Mid(txtNumLot.Text, i - 28, 1) & " ")
             SerialPort1.Write(Command, 0, 2)
             Thread.Sleep(60)
             Application.DoEvents()
@@ -454,13 +450,13 @@ Partial Public Class frmMain
         'Wafer Number ======================================================================
         For i = 35 To 38
             Command(0) = &H48    'Select Address to be written
-            Command(1) = Asc(CStr(i))
+            Command(1) = i
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
 
             Command(0) = &H4A    'Select Data to be written
-            Command(1) = Asc(Mid(txtNumWafer.Text, i - 34, 1))
+            Command(1) = Asc(Mid(txtNumWafer.Text, i - 34, 1) & " ")
             SerialPort1.Write(Command, 0, 2)
             Thread.Sleep(60)
             Application.DoEvents()
@@ -476,7 +472,7 @@ Partial Public Class frmMain
 
         For i = 86 To 100
             Command(0) = &H48    'Select Address to be written
-            Command(1) = Asc(CStr(i))
+            Command(1) = i
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -498,7 +494,7 @@ Partial Public Class frmMain
 
         For i = 101 To 116
             Command(0) = &H48    'Select Address to be written
-            Command(1) = Asc(CStr(i))
+            Command(1) = i
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -522,13 +518,13 @@ Partial Public Class frmMain
         For i = 117 To 134 Step 2
 
             Command(0) = &H48    'Select Address to be written
-            Command(1) = Asc(CStr(i))
+            Command(1) = i
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
 
             Command(0) = &H4A    'Select Data to be written
-            Command(1) = Fix(Val(txtBoxGammaArray(Counter2 Mod 8).Text) / 256)
+            Command(1) = Fix(Val(txtBoxGammaArray(Counter2).Text) / 256)
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -541,13 +537,13 @@ Partial Public Class frmMain
 
 
             Command(0) = &H48    'Select Address to be written
-            Command(1) = Asc(CStr(i))
+            Command(1) = i + 1
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(10)
 
             Command(0) = &H4A    'Select Data to be written
-            Command(1) = Fix(Val(txtBoxGammaArray(Counter2 Mod 8).Text) Mod 256)
+            Command(1) = Fix(Val(txtBoxGammaArray(Counter2).Text) Mod 256)
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -566,13 +562,13 @@ Partial Public Class frmMain
         'Date -----------------------------
         'MONTH
         Command(0) = &H48    'Select Address to be written
-        Command(1) = Asc(CStr(&H88))
+        Command(1) = &H88
         SerialPort1.Write(Command, 0, 2)
         Application.DoEvents()
         Thread.Sleep(60)
 
         Command(0) = &H4A    'Select Data to be written
-        Command(1) = Asc(CStr(Month(Today)))
+        Command(1) = Month(Today)
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
@@ -584,13 +580,13 @@ Partial Public Class frmMain
 
         'DAY
         Command(0) = &H48    'Select Address to be written
-        Command(1) = Asc(CStr(&H89))
+        Command(1) = &H89
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
 
         Command(0) = &H4A    'Select Data to be written
-        Command(1) = Asc(CStr(Microsoft.VisualBasic.Day(Today)))
+        Command(1) = Microsoft.VisualBasic.Day(Today)
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
@@ -602,13 +598,13 @@ Partial Public Class frmMain
 
         'YEAR 20
         Command(0) = &H48    'Select Address to be written
-        Command(1) = Asc(CStr(&H8A))
+        Command(1) = &H8A
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
 
         Command(0) = &H4A    'Select Data to be written
-        Command(1) = Asc(Microsoft.VisualBasic.Left(CStr(Microsoft.VisualBasic.Year(Today)), 2))
+        Command(1) = CInt(Microsoft.VisualBasic.Left(CStr(Microsoft.VisualBasic.Year(Today)), 2))
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
@@ -620,13 +616,13 @@ Partial Public Class frmMain
 
         'YEAR,08
         Command(0) = &H48    'Select Address to be written
-        Command(1) = Asc(CStr(&H8B))
+        Command(1) = &H8B
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()
 
         Command(0) = &H4A    'Select Data to be written
-        Command(1) = Asc(Microsoft.VisualBasic.Right(CStr(Microsoft.VisualBasic.Year(Today)), 2))
+        Command(1) = CInt(Microsoft.VisualBasic.Right(CStr(Microsoft.VisualBasic.Year(Today)), 2))
         SerialPort1.Write(Command, 0, 2)
         Thread.Sleep(60)
         Application.DoEvents()

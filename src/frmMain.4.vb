@@ -97,12 +97,12 @@ Partial Public Class frmMain
             System.Threading.Thread.Sleep(60)
             Buffer(0) = &H4A
             ' A lot number starting with "L" is written from its third character (29 - 26 = 3) to
-            ' its eighth; any other is written from its first to its sixth. The text therefore
-            ' needs eight or six characters, or Asc("") throws.
+            ' its eighth; any other is written from its first to its sixth. Characters past the
+            ' end of the text are written as spaces.
             If Mid$(txtNumLot.Text, 1, 1) = "L" Then
-                Buffer(1) = Asc(Mid$(txtNumLot.Text, EEPROMAddress1 - 26, 1))
+                Buffer(1) = Asc(Mid$(txtNumLot.Text, EEPROMAddress1 - 26, 1) & " ")
             Else
-                Buffer(1) = Asc(Mid$(txtNumLot.Text, EEPROMAddress1 - 28, 1))
+                Buffer(1) = Asc(Mid$(txtNumLot.Text, EEPROMAddress1 - 28, 1) & " ")
             End If
             SerialPort1.Write(Buffer, 0, 2)
             System.Threading.Thread.Sleep(60)
@@ -125,9 +125,9 @@ Partial Public Class frmMain
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
             Buffer(0) = &H4A
-            ' Addresses 35 to 38 take characters 1 to 4, so the wafer text needs at least four
-            ' characters.
-            Buffer(1) = Asc(Mid$(txtNumWafer.Text, EEPROMAddress1 - 34, 1))
+            ' Addresses 35 to 38 take characters 1 to 4; a shorter wafer text is padded with
+            ' spaces.
+            Buffer(1) = Asc(Mid$(txtNumWafer.Text, EEPROMAddress1 - 34, 1) & " ")
             SerialPort1.Write(Buffer, 0, 2)
             System.Threading.Thread.Sleep(60)
             System.Windows.Forms.Application.DoEvents()
@@ -178,8 +178,9 @@ Partial Public Class frmMain
         Next
 
         FPGAAddress = 0
-        ' This runs nine passes, from 117 to 133, with FPGAAddress going 0 to 8. Mod 8 makes the
-        ' ninth pass reuse gamma box 0.
+        ' This runs nine passes, from 117 to 133, with FPGAAddress going 0 to 8 over the nine
+        ' gamma boxes. Each value takes two addresses: the high byte at EEPROMAddress1, the low
+        ' byte at the next.
         For EEPROMAddress1 = 117 To 134 Step 2
             Buffer(0) = &H48
             Buffer(1) = EEPROMAddress1
@@ -189,7 +190,7 @@ Partial Public Class frmMain
             Buffer(0) = &H4A
             ' Each gamma value is sent high byte first, then low byte. For 1000 that is Fix(1000 /
             ' 256) = 3, then 1000 Mod 256 = 232.
-            Buffer(1) = Fix(Val(txtBoxGammaArray(FPGAAddress Mod 8).Text) / 256)
+            Buffer(1) = Fix(Val(txtBoxGammaArray(FPGAAddress).Text) / 256)
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
@@ -202,12 +203,12 @@ Partial Public Class frmMain
             System.Threading.Thread.Sleep(60)
 
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1
+            Buffer(1) = EEPROMAddress1 + 1
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(10)
             Buffer(0) = &H4A
-            Buffer(1) = Fix(Val(txtBoxGammaArray(FPGAAddress Mod 8).Text) Mod 256)
+            Buffer(1) = Fix(Val(txtBoxGammaArray(FPGAAddress).Text) Mod 256)
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
@@ -229,13 +230,12 @@ Partial Public Class frmMain
         System.Windows.Forms.Application.DoEvents()
         System.Threading.Thread.Sleep(60)
         Buffer(0) = &H4A
-        ' Asc takes the first character of the number's text. September stores 57, the code of
-        ' "9", and a two-digit month stores only its first digit.
-        Buffer(1) = Asc(DateAndTime.Month(Today))
+        ' The date is stored as numbers: month, day, then the year's first and last two digits.
+        Buffer(1) = DateAndTime.Month(Today)
         SerialPort1.Write(Buffer, 0, 2)
         System.Threading.Thread.Sleep(60)
         System.Windows.Forms.Application.DoEvents()
-        txtSoftMesg.Text = txtSoftMesg.Text & Chr(Buffer(1)) & ",  " & vbCrLf
+        txtSoftMesg.Text = txtSoftMesg.Text & Buffer(1) & ",  " & vbCrLf
 
 
         Buffer(0) = &H77
@@ -249,11 +249,11 @@ Partial Public Class frmMain
         System.Threading.Thread.Sleep(60)
         System.Windows.Forms.Application.DoEvents()
         Buffer(0) = &H4A
-        Buffer(1) = Asc(DateAndTime.Day(Today))
+        Buffer(1) = DateAndTime.Day(Today)
         SerialPort1.Write(Buffer, 0, 2)
         System.Threading.Thread.Sleep(60)
         System.Windows.Forms.Application.DoEvents()
-        txtSoftMesg.Text = txtSoftMesg.Text & Chr(Buffer(1)) & ",  " & vbCrLf
+        txtSoftMesg.Text = txtSoftMesg.Text & Buffer(1) & ",  " & vbCrLf
 
         Buffer(0) = &H77
         SerialPort1.Write(Buffer, 0, 1)
@@ -266,13 +266,12 @@ Partial Public Class frmMain
         System.Threading.Thread.Sleep(60)
         System.Windows.Forms.Application.DoEvents()
         Buffer(0) = &H4A
-        ' Left and Right each take two characters of the year's text, and Asc keeps only the first
-        ' of them.
-        Buffer(1) = Asc(Strings.Left(DateAndTime.Year(Today), 2))
+        ' Left and Right each take two digits of the year's text: 2008 is stored as 20 and 8.
+        Buffer(1) = CInt(Strings.Left(DateAndTime.Year(Today), 2))
         SerialPort1.Write(Buffer, 0, 2)
         System.Threading.Thread.Sleep(60)
         System.Windows.Forms.Application.DoEvents()
-        txtSoftMesg.Text = txtSoftMesg.Text & Chr(Buffer(1)) & ",  " & vbCrLf
+        txtSoftMesg.Text = txtSoftMesg.Text & Buffer(1) & ",  " & vbCrLf
 
 
         Buffer(0) = &H77
@@ -286,11 +285,11 @@ Partial Public Class frmMain
         System.Threading.Thread.Sleep(60)
         System.Windows.Forms.Application.DoEvents()
         Buffer(0) = &H4A
-        Buffer(1) = Asc(Strings.Right(DateAndTime.Year(Today), 2))
+        Buffer(1) = CInt(Strings.Right(DateAndTime.Year(Today), 2))
         SerialPort1.Write(Buffer, 0, 2)
         System.Threading.Thread.Sleep(60)
         System.Windows.Forms.Application.DoEvents()
-        txtSoftMesg.Text = txtSoftMesg.Text & Chr(Buffer(1)) & ",  " & vbCrLf
+        txtSoftMesg.Text = txtSoftMesg.Text & Buffer(1) & ",  " & vbCrLf
 
 
         Buffer(0) = &H77

@@ -178,9 +178,27 @@ Public Class BoardTests
         Dim Registers As String() = Enumerable.Range(0, 24).Select(Function(i) (i * 9 + 2).ToString("X2")).ToArray()
         Main.SetTexts("txtBoxArray", Registers)
         Main.SetText("txtNumSerial", "ab123")
+        ' A lot beginning with L is written from its third character; what lot and wafer lack, as spaces.
+        Main.SetText("txtNumLot", "L7PA3")
+        Main.SetText("txtNumWafer", "W4")
+        Dim Padded As String() = Logged(Sub() Main.Click("btnEEPROMWrite"))
+        For a As Integer = 29 To 38
+            Assert.Contains("write e " & Hex(a) & " = " & Hex(AscW("PA3   W4  "(a - 29))), Padded)
+        Next
         Main.SetText("txtNumLot", "E12345")
         Main.SetText("txtNumWafer", "W042")
-        Main.Click("btnEEPROMWrite")
+        Dim Gamma As String() = {"1000", "900", "800", "700", "600", "500", "400", "300", "513"}
+        Main.SetTexts("txtBoxGammaArray", Gamma)
+        Dim Log As String() = Logged(Sub() Main.Click("btnEEPROMWrite"))
+        ' Each gamma value takes two addresses from 117 on, high byte first; the date is month, day, century, year.
+        For k As Integer = 0 To 8
+            Assert.Contains("write e " & Hex(117 + 2 * k) & " = " & Hex(CInt(Gamma(k)) \ 256), Log)
+            Assert.Contains("write e " & Hex(118 + 2 * k) & " = " & Hex(CInt(Gamma(k)) Mod 256), Log)
+        Next
+        Dim Written As Date = Today
+        For Each Stored In {(136, Written.Month), (137, Written.Day), (138, Written.Year \ 100), (139, Written.Year Mod 100)}
+            Assert.Contains("write e " & Hex(Stored.Item1) & " = " & Hex(Stored.Item2), Log)
+        Next
         Main.SetTexts("txtBoxArray", Enumerable.Repeat("", 24).ToArray())
         Main.SetText("Msgs", "")
         Main.Click("btnReadEEPROM")
