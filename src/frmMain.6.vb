@@ -497,7 +497,7 @@ Partial Public Class frmMain
                     tempByte = I - (addressBits8_15 * 256)
                     addressBits0_7 = tempByte
                 Else
-                    addressBits8_15 = I
+                    addressBits0_7 = I
                 End If
 
                 OutBuffer(0) = addressBits16_23
@@ -612,7 +612,7 @@ Partial Public Class frmMain
 
                 System.Threading.Thread.Sleep(160) ' delay
                 Msgs.Text = "loading Bootloader at Address: " & Address & vbCrLf
-                For J = 0 To &H40
+                For J = 0 To &H3F
                     InBuffer(0) = Btldr(I + J)
                     SerialPort1.Write(InBuffer, 0, 1)
                 Next
@@ -669,7 +669,7 @@ Partial Public Class frmMain
         count = 0
         ' Pages start at &HC0, so the bootloader pages that eraseFlash loads at 0 and &H40 are not
         ' overwritten. With the upper bound &H7FFF - &H40 the last page is &H7F80, and mem is read
-        ' up to index &H7FC0, so mem must be at least that long.
+        ' up to index &H7FBF, so mem must be at least that long.
         For I = MEM_START To MEM_END - &H40 Step &H40
 
             If count = 0 Then
@@ -679,7 +679,7 @@ Partial Public Class frmMain
             ' A page whose bytes are all 255, the erased-flash value, is not sent at all. One
             ' differing byte is enough to send the whole page.
             Temp = False
-            For J = 0 To &H40
+            For J = 0 To &H3F
 
                 If mem(I + J) <> 255 Then
 
@@ -725,7 +725,7 @@ Partial Public Class frmMain
 
                     System.Threading.Thread.Sleep(160) ' delay
                     Msgs.Text = "Loading NEW code at Address: " & Address & vbCrLf
-                    For J = 0 To &H40
+                    For J = 0 To &H3F
 
                         InBuffer(0) = mem(I + J)
                         SerialPort1.Write(InBuffer, 0, 1)

@@ -25,7 +25,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
         ProgramFileTextBox.Text = OpenFileDialog1.FileName
-        LoadHexFile(OpenFileDialog1.FileName)
+        If Not LoadHexFile(OpenFileDialog1.FileName) Then Exit Sub
 
         If Not SerialPort1.IsOpen Then SerialPort1.Open()
 
@@ -70,6 +70,9 @@ Partial Public Class frmMain
         With SerialPort1
             If Not SerialPort1.IsOpen Then
                 Dim count As Integer
+                ' The bootloader answers with single bytes, which the receive handler must leave
+                ' for ReadExisting.
+                ExpectedByteCount = 3
                 SerialPortInit(cmbPort.Text, "9600")
 
                 btnConnect = False
@@ -124,8 +127,7 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' The two 64-byte bootloader pages (and the byte after them) that eraseFlash writes back at 0
-    ''' and &amp;H40.
+    ''' The two 64-byte bootloader pages that eraseFlash writes back at 0 and &amp;H40.
     ''' </summary>
     Private Btldr(&H80) As Byte
 
@@ -137,7 +139,7 @@ Partial Public Class frmMain
         Array.Copy(mem, Btldr, Btldr.Length)
     End Sub
 
-    Public Sub LoadHexFile(ByVal name As String)
+    Public Function LoadHexFile(ByVal name As String) As Boolean
         Dim record As String
         Dim filenum As Long
         Dim byteCount As Integer
@@ -193,7 +195,8 @@ Partial Public Class frmMain
                     ' A data record starting at or beyond 32760 ends the load at once, and any
                     ' records after it are not read.
                     If extAddress + address >= 32760 Then
-                        Exit Sub
+                        FileClose(filenum)
+                        Return True
                     End If
 
                     For j = 1 To byteCount
@@ -206,25 +209,26 @@ Partial Public Class frmMain
                     done = 1
 
                 Case 2     'EA Segment 
-                    extAddress = Val("&h" & Mid(record, 1, 2)) * 16
+                    extAddress = Hex2Dec(Mid(record, 1, 4)) * 16
 
                 Case 4     'EA Linear
                     If byteCount <> 2 Then GoTo LoadError
-                    extAddress = Val("&h" & Mid(record, 3, 2) & Mid(record, 1, 2))
+                    extAddress = Hex2Dec(Mid(record, 1, 4)) * 65536L
             End Select
 
         Loop
 
         FileClose(filenum)
-        Exit Sub
+        Return True
 
 FileError:
         MsgBox("Error opening '" & name & "' for input")
-        Exit Sub
+        Exit Function
 
 LoadError:
+        FileClose(filenum)
         MsgBox("Error loading hex file")
-    End Sub
+    End Function
 
 
     Private Sub CalibrateBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalibrateBtn.Click

@@ -263,12 +263,20 @@ Public Class BoardTests
         Dim Dialog As OpenFileDialog = Main.Field("_OpenFileDialog1")
         Main.Ui(Sub() Dialog.FileName = HexFile)
         Main.SetText("Msgs", "")
+        ' Update LUT, which waits for one byte, goes before it.
+        Main.Click("btnUpdateLUT")
         Dim Log As String() = Logged(Sub() Main.Click("Program"))
         File.Delete(HexFile)
         Assert.Contains("bootloader connect", Log)
         Assert.Equal({"page C0 written", "page 200 written"}, Log.Where(Function(l) l.StartsWith("page")))
         Assert.Equal("Loading NEW code at Address: 000200" & vbCrLf & "   Write OK Finished." & vbNewLine, Main.Text("Msgs"))
         Assert.Equal("38400", Main.Text("txtCurrentBaudRate"))
+        ' A hex file that does not load is not programmed.
+        File.WriteAllLines(HexFile, {":0400C000DEADBEEFC8", "0400C000DEADBEEFC8"})
+        Harness.TakeMessages()
+        Assert.Empty(Logged(Sub() Main.Click("Program")))
+        File.Delete(HexFile)
+        Assert.Equal({"Error loading hex file"}, Harness.TakeMessages())
     End Sub
 
     <Fact>

@@ -111,11 +111,13 @@ Public Class StartTests
         Dim Main As New Harness()
         Harness.TakeMessages()
         Dim HexFile As String = Path.GetTempFileName()
-        File.WriteAllLines(HexFile, {":0400C000DEADBEEFC8", ":02010000AA5500", ":00000001FF"})
+        ' Segment 0100h puts the next record at 1010h; linear 0001h is past the image and ends the load.
+        File.WriteAllLines(HexFile, {":0400C000DEADBEEFC8", ":02010000AA5500", ":020000020100FB", ":020010001234A8", ":020000040001F9", ":02000000CAFE36", ":00000001FF"})
         Main.Invoke("LoadHexFile", HexFile)
         Dim Mem As Byte() = Main.Form.mem
         Assert.Equal(New Byte() {&HFF, &HDE, &HAD, &HBE, &HEF, &HFF}, Mem.Skip(&HBF).Take(6).ToArray())
         Assert.Equal(New Byte() {&HAA, &H55}, Mem.Skip(&H100).Take(2).ToArray())
+        Assert.Equal(New Byte() {&H12, &H34}, Mem.Skip(&H1010).Take(2).ToArray())
         Assert.Empty(Harness.TakeMessages())
         File.WriteAllLines(HexFile, {"0400C000DEADBEEFC8"})
         Main.Invoke("LoadHexFile", HexFile)

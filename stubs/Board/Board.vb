@@ -210,7 +210,7 @@ Module Board
                     Log("bootloader read " & Hex(PageAddress))
                     Exit Sub
                 End If
-                For i As Integer = 0 To &H40
+                For i As Integer = 0 To &H3F
                     Flash(PageAddress + i) = NextByte()
                 Next
                 Log("page " & Hex(PageAddress) & " written")
