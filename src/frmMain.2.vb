@@ -660,11 +660,10 @@ Partial Public Class frmMain
 			_100msCounter = 0
 			Do Until RxString.Contains("0A" & " " & "0D")
 				Application.DoEvents()
-				' If no terminator arrives before the counter passes 2, the sub returns here. The
-				' remaining addresses are not read, and the port close and EnableBtns below do not
-				' run.
+				' If no terminator arrives before the counter passes 2, the reading stops here. The
+				' remaining addresses are not read; the port is closed and the buttons enabled below.
 				If _100msCounter > 2 Then
-					Exit Sub
+					Exit For
 				End If
 			Loop
 

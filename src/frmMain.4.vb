@@ -592,6 +592,11 @@ Partial Public Class frmMain
 
         Do Until (RxString.Contains("0A 0D"))
             System.Windows.Forms.Application.DoEvents()
+
+            If _100msCounter > 2 Then
+                ReadFPGARegister = CheckSerialResponseTime()
+                Exit Function
+            End If
         Loop
 
         ReDim ReadInString(1)
@@ -911,6 +916,11 @@ Partial Public Class frmMain
             System.Windows.Forms.Application.DoEvents()
 
             System.Threading.Thread.Sleep(10)
+
+            If _100msCounter > 2 Then
+                WriteRegister = CheckSerialResponseTime()
+                Exit Function
+            End If
         Loop
 
         ReDim ReadInString(1)

@@ -61,7 +61,7 @@ Partial Public Class frmMain
         WorD = New Byte(1) {}
 
         ' The port is closed first so it can be reinitialised at the bootloader's 9600 baud; on
-        ' failure it is left closed.
+        ' failure it is opened again at 38400.
         If SerialPort1.IsOpen Then SerialPort1.Close()
 
         s = ""
@@ -111,6 +111,7 @@ Partial Public Class frmMain
 
                 If Not Found Then
                     SerialPort1.Close()
+                    SerialPortInit(cmbPort.Text, "38400")
                     Msgs.Text = Msgs.Text & "Not Connected"
 
                     btnConnect = False
@@ -377,9 +378,14 @@ LoadError:
         SerialPort1.Write(byteBuffer, 0, 1)
 
         Application.DoEvents()
-        ' This wait ends only when the reply terminator arrives.
+        ' This wait ends when the reply terminator arrives, or with A2Ddata unchanged once the
+        ' counter passes 2.
         Do Until RxString.Contains("0A 0D")
             Application.DoEvents()
+            If _100msCounter > 2 Then
+                SerialTransmissionFlag = False
+                Exit Sub
+            End If
         Loop
 
         lowbyte = RxString.ToCharArray(0, 2)
@@ -502,9 +508,10 @@ LoadError:
             _100msCounter = 0
             Do While RxString.Contains("0A 0D") = False
                 Application.DoEvents()
-                ' A missing reply ends the whole read at this point.
+                ' A missing reply ends the read at this point; the port is closed and the buttons
+                ' enabled below.
                 If _100msCounter > 2 Then
-                    Exit Sub
+                    Exit For
                 End If
             Loop
 
@@ -652,6 +659,10 @@ LoadError:
 
         Do Until RxString.Contains("0A 0D")
             Application.DoEvents()
+            If _100msCounter > 2 Then
+                SerialTransmissionFlag = False
+                Return ""
+            End If
         Loop
 
         ' Reply pairs are space separated, so the second pair starts at offset 3; the value is

@@ -280,8 +280,8 @@ Public Class BoardTests
     End Sub
 
     <Fact>
-    Public Sub ReadWithoutAnswersGivesFFAndStopsWithAMessage()
-        Dim Silent As Process = Process.Start("socat", "pty,link=/dev/ttyUSB8,rawer,echo=0 EXEC:""sleep 120""")
+    Public Sub WithoutAnswersEachWaitGivesUpAndTheButtonsComeBack()
+        Dim Silent As Process = Process.Start("socat", "pty,link=/dev/ttyUSB8,rawer,echo=0 EXEC:""sleep 300""")
         Try
             For i As Integer = 1 To 50
                 If File.Exists("/dev/ttyUSB8") Then Exit For
@@ -294,6 +294,29 @@ Public Class BoardTests
             Unplugged.Click("btnReadRegisters")
             Assert.Equal({"Serial communication or device Issue, Confirm a good device is plugged in, then Check cables"}, Harness.TakeMessages())
             Assert.Equal({"FF", "FF", "FF", "5A"}, Unplugged.Texts("txtBoxArray", 3))
+            Unplugged.SetText("A2Ddata", "")
+            Unplugged.Click("A2DReadbtn")
+            Assert.Equal("", Unplugged.Text("A2Ddata"))
+            Unplugged.Click("btnVGNRead")
+            Assert.All(Unplugged.Texts("txtBoxVGNArray", 7), Sub(t) Assert.Equal("0", t))
+            Unplugged.Click("btnReadEEPROM")
+            Assert.True(Unplugged.Ui(Function() Unplugged.Control(Of Button)("btnReadRegisters").Enabled))
+            ' Other products' register writes and FPGA reads give FF.
+            Unplugged.Click("btnProdWUXGA")
+            Unplugged.Scroll("scrlBRT1", 50)
+            Assert.Equal({"FF", "50"}, {Unplugged.Texts("txtBoxArray", 19)(19), Unplugged.Text("txtBRT1")})
+            Unplugged.Click("btnFPGARead")
+            Assert.All(Unplugged.Texts("txtBoxFPGAArray", 5), Sub(t) Assert.Equal("FF", t))
+            ' A bootloader that does not answer leaves the port at 38400 again.
+            Dim HexFile As String = Path.GetTempFileName() & ".hex"
+            File.WriteAllLines(HexFile, {":0400C000DEADBEEFC8", ":00000001FF"})
+            Dim Dialog As OpenFileDialog = Unplugged.Field("_OpenFileDialog1")
+            Unplugged.Ui(Sub() Dialog.FileName = HexFile)
+            Harness.TakeMessages()
+            Unplugged.Click("Program")
+            File.Delete(HexFile)
+            Assert.Equal({"You must be connected to the bootloader first"}, Harness.TakeMessages())
+            Assert.Equal("38400", Unplugged.Text("txtCurrentBaudRate"))
             Unplugged.ClosePort()
         Finally
             Silent.Kill()
