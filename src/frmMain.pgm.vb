@@ -196,8 +196,7 @@ Partial Public Class frmMain
                     ' A data record starting at or beyond 32760 ends the load at once, and any
                     ' records after it are not read.
                     If extAddress + address >= 32760 Then
-                        FileClose(filenum)
-                        Return True
+                        Exit Do
                     End If
 
                     For j = 1 To byteCount
