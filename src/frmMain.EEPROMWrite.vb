@@ -337,7 +337,7 @@ Partial Public Class frmMain
     ''' buffers and does not check the serial number length: a shorter one is padded with spaces.
     ''' </summary>
     Private Sub EEPROMWriteFlex()
-        Dim i As Byte, cont As Byte
+        Dim i As Byte
         Dim Command(9) As Byte
         Dim strData As String
         Dim Counter2 As Byte

@@ -449,10 +449,7 @@ Partial Public Class frmMain
         Dim Success As Boolean
         Dim I As Long
 
-        Dim count As Integer
-        Dim rPtr As String = Nothing
         Dim tempByte As Byte
-        Dim InBuffer(1) As Byte
         Dim addressBits16_23 As Byte   ' addressBits16_22 in Bootloader docs.
         Dim addressBits8_15 As Byte
         Dim addressBits0_7 As Byte
@@ -473,17 +470,11 @@ Partial Public Class frmMain
         MEM_END = 256
 
 
-        rPtr = Nothing
         SerialPort1.DiscardInBuffer()
-        count = 0
         ' Covers 0 to 256 in steps of 64, five requests in all, each with command byte 0.
         For I = MEM_START To MEM_END Step 64
 
-            If count = 0 Then
-                count = 16
-            End If
             With SerialPort1
-                rPtr = Nothing
                 Address = Hex$(I) : Do While Len(Address) < 6 : Address = "0" & Address : Loop
 
                 addressBits16_23 = &H0
@@ -511,7 +502,6 @@ Partial Public Class frmMain
                 System.Windows.Forms.Application.DoEvents()
                 System.Threading.Thread.Sleep(100) ' delay
             End With
-            count -= 1
 
         Next
 
@@ -521,7 +511,6 @@ Partial Public Class frmMain
     Private Sub eraseFlash()
         Dim Address As String
         Dim I As Long
-        Dim count As Integer
         Dim rPtr As String
         Dim LoBits As Long
         Dim InBuffer(1) As Byte
@@ -537,7 +526,6 @@ Partial Public Class frmMain
         SerialPort1.DiscardInBuffer()
 
         addressBits16_23 = 0
-        count = 0
         Dim J As Integer
         For I = MEM_START To (MEM_END - 1024) Step 1024
             With SerialPort1
@@ -648,7 +636,6 @@ Partial Public Class frmMain
         Dim Address As String
         Dim Temp As Boolean
         Dim I As Long
-        Dim count As Integer
         Dim J As Integer
         Dim rPtr As String
         Dim tempByte As Byte
@@ -666,16 +653,11 @@ Partial Public Class frmMain
         rPtr = Nothing
         SerialPort1.DiscardInBuffer()
         addressBits16_23 = 0
-        count = 0
         ' Pages start at &HC0, so the bootloader pages that eraseFlash loads at 0 and &H40 are not
         ' overwritten. With the upper bound &H7FFF - &H40 the last page is &H7F80, and mem is read
         ' up to index &H7FBF, so mem must be at least that long.
         For I = MEM_START To MEM_END - &H40 Step &H40
 
-            If count = 0 Then
-                count = 16
-
-            End If
             ' A page whose bytes are all 255, the erased-flash value, is not sent at all. One
             ' differing byte is enough to send the whole page.
             Temp = False
@@ -757,8 +739,6 @@ Partial Public Class frmMain
                 End With
             End If
 
-
-            count -= 1
 
         Next
 

@@ -436,7 +436,6 @@ Partial Public Class frmMain
 
     Private Function ReadRegister(ByVal RegAddr As Integer) As String
         'Read Value From SXGA Graphic chip Via USB serial Port
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
 
@@ -505,7 +504,6 @@ Partial Public Class frmMain
 
     Private Function ReadRegisterXGA(ByVal RegAddr As Integer) As String
         'Read Value From SXGA Graphic chip Via USB serial Port
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
 
@@ -559,7 +557,6 @@ Partial Public Class frmMain
 
     Private Function ReadFPGARegister(ByVal RegAddr As Integer) As String
         'Read Value From SXGA Graphic chip Via USB serial Port
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
         Dim Buffer(9) As Byte
@@ -609,7 +606,6 @@ Partial Public Class frmMain
 
     Private Function ReadGammaRegister(ByVal RegAddr As Integer) As String
         'Read Value From SXGA Graphic chip Via USB serial Port
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
         Dim ReadInString2() As Char
@@ -762,7 +758,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Function ReadOLEDEEPROM(ByVal RegAddr As Integer) As String
         'Read Value on EEPROM Via USB serial Port
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
 
@@ -867,7 +862,6 @@ Partial Public Class frmMain
 
 
     Private Function WriteRegister(ByVal RegAddr As Integer, ByVal data As Integer) As String
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
         If SerialTransmissionFlag Then
@@ -934,7 +928,6 @@ Partial Public Class frmMain
     End Function
 
     Private Function WriteRegisterXGA(ByVal RegAddr As Integer, ByVal data As Integer) As String
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
         If SerialTransmissionFlag Then
@@ -993,7 +986,6 @@ Partial Public Class frmMain
     End Function
 
     Private Function WriteFPGARegister(ByVal RegAddr As Integer, ByVal data As Integer) As String
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
 
@@ -1055,7 +1047,6 @@ Partial Public Class frmMain
     End Function
 
     Private Function WriteGammaRegister(ByVal RegAddr As Integer, ByVal data1 As Integer, ByVal data2 As Integer) As String
-        Dim ReadInValue() As Byte
         Dim ReadInString1 As String
         Dim ReadInString() As Char
 

@@ -1,7 +1,5 @@
 Imports System.IO.Ports
-Imports EEPROM_SCREENS
 Imports System.Threading.Thread
-Imports ExcelAutomation
 Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form
 
@@ -377,7 +375,7 @@ Partial Public Class frmMain
 
 	Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 		If IsProductSelected = 0 Then Exit Sub
-		Dim I, kk, temp1 As Integer
+		Dim I As Integer
 		Dim str As String
 
 		Dim dat(9) As Byte
@@ -421,9 +419,6 @@ Partial Public Class frmMain
 			Application.DoEvents()
 
 		Next
-
-		kk = 0               'eepromFLEX begins from byte 0
-		temp1 = 0
 
 		txtBoxArray(0).Text = "00"
 		txtNumLot.Text = ""
@@ -517,15 +512,13 @@ Partial Public Class frmMain
 
 	Private Sub btnReadEEPROMFLEX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		If IsProductSelected = 0 Then Exit Sub
-		Dim I, kk, temp1 As Integer
+		Dim I As Integer
 		Dim Dat(9) As Byte
 		If SerialPort1.IsOpen = False Then
 			SerialPort1.Open()
 		End If
 		DisableBtns()
 		gbx2.Enabled = True
-		kk = 0
-		temp1 = 0
 
 		txtBoxArray(0).Text = "00"
 		txtNumLot.Text = ""
@@ -616,7 +609,6 @@ Partial Public Class frmMain
 	End Sub
 
 	Private Sub EEPROMRead()
-		Dim L As Long
 		Dim I As Integer
 		Dim Dat(9) As Byte
 
@@ -628,7 +620,6 @@ Partial Public Class frmMain
 		SerialPort1.DiscardOutBuffer()
 		DisableBtns()
 		ExpectedByteCount = 3
-		L = 0
 		For I = 0 To 1
 			Dat(0) = Asc("e")
 			SerialPort1.Write(Dat, 0, 1)

@@ -53,12 +53,9 @@ Partial Public Class frmMain
     ''' poll for about 1.3 s, so a silent target takes roughly 25 s to fail.
     ''' </summary>
     Private Function btnConnect() As Boolean
-        Dim WorD() As Byte
         Dim Found As Boolean
         Dim position As Integer
         Dim s As String
-
-        WorD = New Byte(1) {}
 
         ' The port is closed first so it can be reinitialised at the bootloader's 9600 baud; on
         ' failure it is opened again at 38400.
@@ -465,7 +462,6 @@ LoadError:
 
     Private Sub btnReadEEPROM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReadEEPROM.Click
 
-        Dim count As Long
         Dim byteBuffer(9) As Byte
         Dim i As Integer
 
@@ -478,7 +474,6 @@ LoadError:
         ExpectedByteCount = 3
 
 
-        count = 0
         ' &H65 is sent twice, 60 ms apart, before the stored data is read.
         For i = 0 To 1
             byteBuffer(0) = &H65
