@@ -427,7 +427,7 @@ Partial Public Class frmMain
             End If
 
             If I > 0 Then
-                addressBits0_5 = CInt(I)
+                addressBits0_5 = I
             Else
                 addressBits0_5 = 0
             End If
@@ -538,7 +538,7 @@ Partial Public Class frmMain
                 If I > 65535 Then
 
                     addressBits16_23 = &H19
-                    LoBits = I - CInt(65536)
+                    LoBits = I - 65536
                     addressBits8_15 = Fix(LoBits / 1024)
                     addressBits0_7 = LoBits - (addressBits8_15 * 1024)
 
@@ -686,7 +686,7 @@ Partial Public Class frmMain
                     If I > 65535 Then
 
                         addressBits16_23 = &H19
-                        tempByte = I - CInt(65536)
+                        tempByte = I - 65536
                         addressBits8_15 = Fix(tempByte / 256)
                         addressBits0_7 = tempByte - (addressBits8_15 * 256)
 

@@ -107,7 +107,6 @@ Partial Public Class frmMain
 
         ' The first pair is VBH and the second VCOM. In "3A 7F ..." VBH is "3A" (offset 0) and
         ' VCOM is "7F" (offset 3).
-        ReDim dummy(1)
         dummy = RxString.ToCharArray(0, 2)
         VBH = New String(dummy)
         dummy = RxString.ToCharArray(3, 2)
@@ -142,7 +141,6 @@ Partial Public Class frmMain
             End If
         End While
 
-        ReDim dummy(1)
         Dim s As String = ""
 
         ' After the loop RxString holds at least the end marker. The first two characters are
@@ -191,7 +189,6 @@ Partial Public Class frmMain
             End If
         End While
 
-        ReDim dummy(1)
         j = 0
         ' Pair k starts at offset 3*k, because each value is two hex digits plus a separator.
         ' Register 2 is read from offset 6. The loop is inclusive, so the reply must hold
@@ -259,7 +256,6 @@ Partial Public Class frmMain
         SerialTransmissionFlag = 1
         ExpectedByteCount = 3
         Dim dummy() As Char
-        Dim s As String
         Dim TXData(2) As Byte
         If SerialPort1.IsOpen = 0 Then SerialPort1.Open()
         ' Reading address 0 first sends 'O' to select the active bank. Other addresses go straight
@@ -285,16 +281,13 @@ Partial Public Class frmMain
             ' SXGA reads wait only 3 ticks. On timeout the result comes from
             ' CheckSerialResponseTime, not from RxString.
             If _100msCounter > 2 Then 'serial coms timed out
-                ReadRegisterSXGA = CheckSerialResponseTime() 'returns "" if a response is detected
+                ReadRegisterSXGA = CheckSerialResponseTime() 'returns "FF" after a timeout
                 Exit Function
             End If
         End While
 
-        ReDim dummy(1)
         dummy = RxString.ToCharArray(0, 2)
-        s = New String(dummy)
-
-        ReadRegisterSXGA = s
+        ReadRegisterSXGA = New String(dummy)
         SerialTransmissionFlag = 0
 
     End Function
@@ -311,7 +304,7 @@ Partial Public Class frmMain
         SerialTransmissionFlag = 1
         ExpectedByteCount = 4
         Dim dummy1() As Char, dummy2() As Char
-        Dim s As String, s1 As String, s2 As String
+        Dim s1 As String, s2 As String
         Dim TXData(2) As Byte
         If SerialPort1.IsOpen = 0 Then SerialPort1.Open()
 
@@ -337,12 +330,11 @@ Partial Public Class frmMain
         While (Not RxString.Contains("0A 0D"))
             System.Windows.Forms.Application.DoEvents()
             If _100msCounter > 2 Then 'serial coms timed out
-                ReadGammaRegisterSXGA = CheckSerialResponseTime() 'returns "" if a response is detected
+                ReadGammaRegisterSXGA = CheckSerialResponseTime() 'returns "FF" after a timeout
                 Exit Function
             End If
         End While
 
-        ReDim dummy1(1), dummy2(1)
         dummy1 = RxString.ToCharArray(0, 2)
         dummy2 = RxString.ToCharArray(3, 2)
 
@@ -350,8 +342,7 @@ Partial Public Class frmMain
         s2 = New String(dummy2)
         ' The two reply bytes form a 16-bit value, high byte first. "03 E8" gives 3*256 + 232 =
         ' 1000.
-        s = Hex2Dec(s1) * 256 + Hex2Dec(s2)
-        ReadGammaRegisterSXGA = s
+        ReadGammaRegisterSXGA = Hex2Dec(s1) * 256 + Hex2Dec(s2)
         SerialTransmissionFlag = 0
     End Function
 
@@ -367,7 +358,6 @@ Partial Public Class frmMain
         SerialTransmissionFlag = 1
         ExpectedByteCount = 3
         Dim dummy() As Char
-        Dim s As String
         Dim TXData(1) As Byte
         ' The sequence is 'F', 'F', 'H' with the address, then 'r', each write followed by a 1 ms
         ' pause.
@@ -390,16 +380,13 @@ Partial Public Class frmMain
         While (Not RxString.Contains("0A 0D"))
             System.Windows.Forms.Application.DoEvents()
             If _100msCounter > 2 Then 'serial coms timed out
-                ReadFPGARegisterSXGA = CheckSerialResponseTime() 'returns "" if a response is detected
+                ReadFPGARegisterSXGA = CheckSerialResponseTime() 'returns "FF" after a timeout
                 Exit Function
             End If
         End While
 
-        ReDim dummy(1)
         dummy = RxString.ToCharArray(0, 2)
-        s = New String(dummy)
-
-        ReadFPGARegisterSXGA = s
+        ReadFPGARegisterSXGA = New String(dummy)
         SerialTransmissionFlag = 0
 
     End Function

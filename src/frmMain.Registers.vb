@@ -436,7 +436,6 @@ Partial Public Class frmMain
 
     Private Function ReadRegister(ByVal RegAddr As Integer) As String
         'Read Value From SXGA Graphic chip Via USB serial Port
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
 
         ' SerialTransmissionFlag marks a transfer in progress. DoEvents lets other handlers run
@@ -492,19 +491,16 @@ Partial Public Class frmMain
 
 
 
-        ReDim ReadInString(1)
         ' The "0A 0D" check implies each reply byte appears as two hex digits plus a space. Offset
         ' 6 is then the third byte, so "43 52 5A ..." gives "5A".
         ReadInString = RxString.ToCharArray(6, 2)
-        ReadInString1 = New String(ReadInString)
-        ReadRegister = ReadInString1
+        ReadRegister = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function
 
     Private Function ReadRegisterXGA(ByVal RegAddr As Integer) As String
         'Read Value From SXGA Graphic chip Via USB serial Port
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
 
         If SerialTransmissionFlag Then
@@ -547,17 +543,14 @@ Partial Public Class frmMain
         Loop
 
 
-        ReDim ReadInString(1)
         ReadInString = RxString.ToCharArray(6, 2)
-        ReadInString1 = New String(ReadInString)
-        ReadRegisterXGA = ReadInString1
+        ReadRegisterXGA = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function
 
     Private Function ReadFPGARegister(ByVal RegAddr As Integer) As String
         'Read Value From SXGA Graphic chip Via USB serial Port
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
         Dim Buffer(9) As Byte
         If SerialTransmissionFlag Then
@@ -596,20 +589,16 @@ Partial Public Class frmMain
             End If
         Loop
 
-        ReDim ReadInString(1)
         ReadInString = RxString.ToCharArray(6, 2)
-        ReadInString1 = New String(ReadInString)
-        ReadFPGARegister = ReadInString1
+        ReadFPGARegister = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function
 
     Private Function ReadGammaRegister(ByVal RegAddr As Integer) As String
         'Read Value From SXGA Graphic chip Via USB serial Port
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
         Dim ReadInString2() As Char
-        Dim ReadInString22 As String
 
         If SerialTransmissionFlag Then
             ReadGammaRegister = ""
@@ -656,15 +645,12 @@ Partial Public Class frmMain
 
         Loop
 
-        ReDim ReadInString(1)
         ReDim ReadInString2(1)
         ReadInString = RxString.ToCharArray(6, 2)
         ReadInString2 = RxString.ToCharArray(9, 2)
-        ReadInString1 = New String(ReadInString)
-        ReadInString22 = New String(ReadInString2)
         ' The third reply byte is the low half and the fourth the high half. "34" at offset 6 and
         ' "12" at offset 9 give 0x34 + 0x12 * 256 = 4660.
-        ReadGammaRegister = Hex2Dec(ReadInString1) + (Hex2Dec(ReadInString22) * &H100)
+        ReadGammaRegister = Hex2Dec(New String(ReadInString)) + (Hex2Dec(New String(ReadInString2)) * &H100)
         SerialTransmissionFlag = False
 
     End Function
@@ -681,7 +667,7 @@ Partial Public Class frmMain
         If SerialPort1.IsOpen = False Then
             SerialPort1.Open()
         End If
-        Dim Buffer As Byte() = New Byte(9) {}
+        Dim Buffer(9) As Byte
 
         Buffer(0) = &H43
         Buffer(1) = &H73
@@ -708,13 +694,10 @@ Partial Public Class frmMain
             End If
         Loop
 
-        Dim ReadInString() As Char = New Char(1) {}
-        ReadInString = RxString.ToCharArray(6, 2)
-
-        Dim ReadInString1 As String = New String(ReadInString)
+        Dim ReadInString() As Char = RxString.ToCharArray(6, 2)
 
         ' The register holds hundredths, so 0xDC = 220 is shown as 2.2.
-        txtSystemGamma.Text = Hex2Dec(ReadInString1) / 100
+        txtSystemGamma.Text = Hex2Dec(New String(ReadInString)) / 100
         SerialTransmissionFlag = False
 
     End Sub
@@ -740,7 +723,7 @@ Partial Public Class frmMain
             SerialTransmissionFlag = False
             Exit Sub
         End If
-        Dim Buffer() As Byte = New Byte(2) {}
+        Dim Buffer(2) As Byte
         Buffer(0) = &H6E
         Buffer(1) = GammaValue
         SerialPort1.Write(Buffer, 0, 2)
@@ -758,7 +741,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Function ReadOLEDEEPROM(ByVal RegAddr As Integer) As String
         'Read Value on EEPROM Via USB serial Port
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
 
         If SerialTransmissionFlag Then
@@ -798,10 +780,8 @@ Partial Public Class frmMain
 
         Loop
 
-        ReDim ReadInString(1)
         ReadInString = RxString.ToCharArray(6, 2)
-        ReadInString1 = New String(ReadInString)
-        ReadOLEDEEPROM = ReadInString1
+        ReadOLEDEEPROM = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function
@@ -811,7 +791,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private Function ReadOLEDEEPROMSXGA(ByVal RegAddr As Integer) As String
         'Read Value on EEPROM Via USB serial Port
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
 
         If SerialTransmissionFlag Then
@@ -850,19 +829,16 @@ Partial Public Class frmMain
 
         Loop
 
-        ReDim ReadInString(1)
         ' This reply is read from offset 0, the first byte, unlike the nine-byte commands, which
         ' read offset 6 or 9.
         ReadInString = RxString.ToCharArray(0, 2)
-        ReadInString1 = New String(ReadInString)
-        ReadOLEDEEPROMSXGA = ReadInString1
+        ReadOLEDEEPROMSXGA = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function
 
 
     Private Function WriteRegister(ByVal RegAddr As Integer, ByVal data As Integer) As String
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
         If SerialTransmissionFlag Then
             WriteRegister = ""
@@ -917,18 +893,15 @@ Partial Public Class frmMain
             End If
         Loop
 
-        ReDim ReadInString(1)
         ' The write reply is read at offset 9, the fourth byte; the FPGA and gamma writes read
         ' offset 6 instead.
         ReadInString = RxString.ToCharArray(9, 2)
-        ReadInString1 = New String(ReadInString)
-        WriteRegister = ReadInString1
+        WriteRegister = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function
 
     Private Function WriteRegisterXGA(ByVal RegAddr As Integer, ByVal data As Integer) As String
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
         If SerialTransmissionFlag Then
             WriteRegisterXGA = ""
@@ -977,16 +950,13 @@ Partial Public Class frmMain
 
         Loop
 
-        ReDim ReadInString(1)
         ReadInString = RxString.ToCharArray(9, 2)
-        ReadInString1 = New String(ReadInString)
-        WriteRegisterXGA = ReadInString1
+        WriteRegisterXGA = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function
 
     Private Function WriteFPGARegister(ByVal RegAddr As Integer, ByVal data As Integer) As String
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
 
         If SerialTransmissionFlag Then
@@ -1038,16 +1008,13 @@ Partial Public Class frmMain
 
         Loop
 
-        ReDim ReadInString(1)
         ReadInString = RxString.ToCharArray(6, 2)
-        ReadInString1 = New String(ReadInString)
-        WriteFPGARegister = ReadInString1
+        WriteFPGARegister = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function
 
     Private Function WriteGammaRegister(ByVal RegAddr As Integer, ByVal data1 As Integer, ByVal data2 As Integer) As String
-        Dim ReadInString1 As String
         Dim ReadInString() As Char
 
         If SerialTransmissionFlag Then
@@ -1106,10 +1073,8 @@ Partial Public Class frmMain
 
         Loop
 
-        ReDim ReadInString(1)
         ReadInString = RxString.ToCharArray(6, 2)
-        ReadInString1 = New String(ReadInString)
-        WriteGammaRegister = ReadInString1
+        WriteGammaRegister = New String(ReadInString)
         SerialTransmissionFlag = False
 
     End Function

@@ -344,7 +344,7 @@ Partial Public Class frmMain
 	End Sub
 
 	Private Sub ReceivedByte(ByVal [text] As String)
-		rtbReceived.Text = [text].ToString
+		rtbReceived.Text = [text]
 	End Sub
 	Private Sub ReceivedText(ByVal [text] As String)
 		' InvokeRequired required compares the thread ID of the
@@ -401,13 +401,13 @@ Partial Public Class frmMain
 		' byte 4.
 		For I = 0 To &H400
 			dat(0) = Asc("H")
-			dat(1) = CInt(I Mod &H100)
+			dat(1) = I Mod &H100
 			SerialPort1.Write(dat, 0, 2)
 			Application.DoEvents()
 			Sleep(10)
 
 			dat(0) = Asc("J")
-			dat(1) = CInt(I Mod &H100)
+			dat(1) = I Mod &H100
 			SerialPort1.Write(dat, 0, 2)
 			Sleep(10)
 			Application.DoEvents()
@@ -476,7 +476,7 @@ Partial Public Class frmMain
 			' The address is sent in two parts: the low byte with "H", then the high byte with
 			' "9". For example, 0x1A3 is sent as H A3, then 9 01.
 			dat(0) = Asc("H")
-			dat(1) = CInt(RegAddr Mod &H100)
+			dat(1) = RegAddr Mod &H100
 			SerialPort1.Write(dat, 0, 2)
 			Sleep(10)
 			Application.DoEvents()
@@ -501,7 +501,6 @@ Partial Public Class frmMain
 			End If
 		Loop
 
-		ReDim tempchararray(2)
 		tempchararray = RxString.ToCharArray(0, 2)
 		temp = New String(tempchararray)
 
