@@ -13,7 +13,7 @@ Partial Public Class frmMain
     Private Sub EEPROMWrite()
         Dim i As Byte, cont As Byte
         Dim Command(9) As Byte
-        Dim Counter2 As Byte
+        Dim GammaIndex As Byte
 
         'Open Serial Port
         If Not (SerialPort1.IsOpen = True) Then
@@ -28,7 +28,7 @@ Partial Public Class frmMain
         ' Sub is still running on the UI thread. Each Thread.Sleep freezes the form for its
         ' length.
         DisableBtns()
-        Counter2 = 0
+        GammaIndex = 0
 
         ' Uppercasing comes before the length check and the sends, so letters are stored as
         ' uppercase codes and the boxes show what was written.
@@ -203,8 +203,8 @@ Partial Public Class frmMain
         txtSoftMesg.Text = txtSoftMesg.Text & "Writing GAMMA Values. " & vbCrLf
 
         'GAMMA Values
-        Counter2 = 0
-        ' Nine passes at addresses 117, 119 … 133, one for each gamma box 0 to 8 (Counter2). The
+        GammaIndex = 0
+        ' Nine passes at addresses 117, 119 … 133, one for each gamma box 0 to 8 (GammaIndex). The
         ' high byte goes to address i and the low byte to i + 1.
         For i = 117 To 134 Step 2
 
@@ -218,7 +218,7 @@ Partial Public Class frmMain
             ' Gamma boxes are read as decimal with Val, not as hex. Fix drops the fraction of the
             ' floating division: 1000 / 256 = 3.906 gives high byte 3. A value of 65536 or more
             ' gives a high byte above 255, and the Byte assignment overflows.
-            Command(1) = Fix(Val(txtBoxGammaArray(Counter2).Text) / 256)
+            Command(1) = Fix(Val(txtBoxGammaArray(GammaIndex).Text) / 256)
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -236,12 +236,12 @@ Partial Public Class frmMain
 
             Command(0) = &H4A    'Select Data to be written
             ' Low byte of the same value: 1000 Mod 256 = 232, and 3 * 256 + 232 = 1000.
-            Command(1) = Fix(Val(txtBoxGammaArray(Counter2).Text) Mod 256)
+            Command(1) = Fix(Val(txtBoxGammaArray(GammaIndex).Text) Mod 256)
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
 
-            Counter2 = Counter2 + 1
+            GammaIndex = GammaIndex + 1
 
             Command(0) = &H77
             SerialPort1.Write(Command, 0, 1)
@@ -340,7 +340,7 @@ Partial Public Class frmMain
         Dim i As Byte
         Dim Command(9) As Byte
         Dim strData As String
-        Dim Counter2 As Byte
+        Dim GammaIndex As Byte
 
         'Open Serial Port
         If Not (SerialPort1.IsOpen = True) Then
@@ -514,7 +514,7 @@ Partial Public Class frmMain
         txtSoftMesg.Text = txtSoftMesg.Text & "Writing GAMMA Values. " & vbCrLf
 
         'GAMMA Values
-        Counter2 = 0
+        GammaIndex = 0
         For i = 117 To 134 Step 2
 
             Command(0) = &H48    'Select Address to be written
@@ -524,7 +524,7 @@ Partial Public Class frmMain
             Thread.Sleep(60)
 
             Command(0) = &H4A    'Select Data to be written
-            Command(1) = Fix(Val(txtBoxGammaArray(Counter2).Text) / 256)
+            Command(1) = Fix(Val(txtBoxGammaArray(GammaIndex).Text) / 256)
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
@@ -543,12 +543,12 @@ Partial Public Class frmMain
             Thread.Sleep(10)
 
             Command(0) = &H4A    'Select Data to be written
-            Command(1) = Fix(Val(txtBoxGammaArray(Counter2).Text) Mod 256)
+            Command(1) = Fix(Val(txtBoxGammaArray(GammaIndex).Text) Mod 256)
             SerialPort1.Write(Command, 0, 2)
             Application.DoEvents()
             Thread.Sleep(60)
 
-            Counter2 = Counter2 + 1
+            GammaIndex = GammaIndex + 1
 
             Command(0) = &H38
             SerialPort1.Write(Command, 0, 1)

@@ -72,7 +72,7 @@ Partial Public Class frmMain
             ' 65535 makes the Byte conversion throw, and non-numeric text counts as 0 through Val.
             txtBoxGammaArrayMSB = Fix(Val(txtBoxGammaArray(i).Text) / 256)
 
-            Dim txtBoxGammaArraLSB As Byte = Val(txtBoxGammaArray(i).Text) - txtBoxGammaArrayMSB * 256
+            Dim txtBoxGammaArrayLSB As Byte = Val(txtBoxGammaArray(i).Text) - txtBoxGammaArrayMSB * 256
 
             Select Case DUT
                 Case "REV2"
@@ -86,19 +86,19 @@ Partial Public Class frmMain
                     WriteGammaRegisterSXGA(i, Val(txtBoxGammaArray(i).Text))
 
                 Case "WUXGA"
-                    WriteGammaRegister(i, txtBoxGammaArrayMSB, txtBoxGammaArraLSB)
+                    WriteGammaRegister(i, txtBoxGammaArrayMSB, txtBoxGammaArrayLSB)
                     If i = 8 Then
                         ' After the ninth write the device gets 100 ms instead of 1 ms before the
                         ' buttons come back.
                         System.Threading.Thread.Sleep(100) ' Give it a longer time to settle
                     End If
                 Case "SXGA096"
-                    WriteGammaRegister(i, txtBoxGammaArrayMSB, txtBoxGammaArraLSB)
+                    WriteGammaRegister(i, txtBoxGammaArrayMSB, txtBoxGammaArrayLSB)
                     If i = 8 Then
                         System.Threading.Thread.Sleep(100) ' Give it a longer time to settle
                     End If
                 Case "DSVGA"
-                    WriteGammaRegister(i, txtBoxGammaArrayMSB, txtBoxGammaArraLSB)
+                    WriteGammaRegister(i, txtBoxGammaArrayMSB, txtBoxGammaArrayLSB)
                     If i = 8 Then
                         System.Threading.Thread.Sleep(100) ' Give it a longer time to settle
                     End If
@@ -459,7 +459,7 @@ Partial Public Class frmMain
             SerialPort1.Open()
         End If
         ' Reading needs a running bootloader; without a connection nothing is sent.
-        Success = btnConnect()
+        Success = ConnectToBootloader()
         System.Windows.Forms.Application.DoEvents()
         If Not Success Then
             MsgBox("You must be connected to the bootloader first")
@@ -634,7 +634,7 @@ Partial Public Class frmMain
 
     Private Sub writeProgram()
         Dim Address As String
-        Dim Temp As Boolean
+        Dim PageHasData As Boolean
         Dim I As Long
         Dim J As Integer
         Dim rPtr As String
@@ -660,18 +660,18 @@ Partial Public Class frmMain
 
             ' A page whose bytes are all 255, the erased-flash value, is not sent at all. One
             ' differing byte is enough to send the whole page.
-            Temp = False
+            PageHasData = False
             For J = 0 To &H3F
 
                 If mem(I + J) <> 255 Then
 
-                    Temp = True
+                    PageHasData = True
                     Exit For
 
                 End If
             Next
 
-            If Temp Then
+            If PageHasData Then
                 With SerialPort1
 
                     SerialPort1.DiscardOutBuffer()

@@ -7,8 +7,8 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Sub btnEEPROMWrite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEEPROMWrite.Click
-        Dim EEPROMAddress1 As Byte
-        Dim FPGAAddress As Byte
+        Dim EEPROMAddress As Byte
+        Dim GammaIndex As Byte
         Dim Buffer(9) As Byte
 
         If SerialPort1.IsOpen = False Then
@@ -19,7 +19,7 @@ Partial Public Class frmMain
         SerialPort1.DiscardInBuffer()
         SerialPort1.DiscardOutBuffer()
         DisableBtns()
-        FPGAAddress = 0
+        GammaIndex = 0
 
         ' The boxes are upper-cased before writing, so the EEPROM stores the capitalized text and
         ' the boxes show exactly what is written.
@@ -31,7 +31,7 @@ Partial Public Class frmMain
 
         ' This byte pair goes out twice, before any field is checked, so it is sent even when the
         ' serial length check below fails.
-        For EEPROMAddress1 = 0 To 1
+        For EEPROMAddress = 0 To 1
             Buffer(0) = &H65
             SerialPort1.Write(Buffer, 0, 1)
             System.Windows.Forms.Application.DoEvents()
@@ -49,14 +49,14 @@ Partial Public Class frmMain
         End If
 
         'Write the 5 bytes of Serial
-        For EEPROMAddress1 = 0 To 4
+        For EEPROMAddress = 0 To 4
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1
+            Buffer(1) = EEPROMAddress
             SerialPort1.Write(Buffer, 0, 2)
             System.Threading.Thread.Sleep(10)
             System.Windows.Forms.Application.DoEvents()
             Buffer(0) = &H4A
-            Buffer(1) = Asc(Mid$(txtNumSerial.Text, EEPROMAddress1 + 1, 1))
+            Buffer(1) = Asc(Mid$(txtNumSerial.Text, EEPROMAddress + 1, 1))
             SerialPort1.Write(Buffer, 0, 2)
             System.Threading.Thread.Sleep(10)
             System.Windows.Forms.Application.DoEvents()
@@ -69,15 +69,15 @@ Partial Public Class frmMain
         Next
 
         'Write the Lookup Table 0r 28 Bytes
-        For EEPROMAddress1 = 5 To 28
+        For EEPROMAddress = 5 To 28
             ' Addresses 5 to 28 take txtBoxArray(0) to txtBoxArray(23), which is 24 values.
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1
+            Buffer(1) = EEPROMAddress
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
             Buffer(0) = &H4A
-            Buffer(1) = Hex2Dec(txtBoxArray(EEPROMAddress1 - 5).Text)
+            Buffer(1) = Hex2Dec(txtBoxArray(EEPROMAddress - 5).Text)
             SerialPort1.Write(Buffer, 0, 2)
             System.Threading.Thread.Sleep(60)
             System.Windows.Forms.Application.DoEvents()
@@ -89,9 +89,9 @@ Partial Public Class frmMain
         Next
 
         'Write the Lot Number ( L7PA3 / LYF32
-        For EEPROMAddress1 = 29 To 34
+        For EEPROMAddress = 29 To 34
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1
+            Buffer(1) = EEPROMAddress
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
@@ -100,9 +100,9 @@ Partial Public Class frmMain
             ' its eighth; any other is written from its first to its sixth. Characters past the
             ' end of the text are written as spaces.
             If Mid$(txtNumLot.Text, 1, 1) = "L" Then
-                Buffer(1) = Asc(Mid$(txtNumLot.Text, EEPROMAddress1 - 26, 1) & " ")
+                Buffer(1) = Asc(Mid$(txtNumLot.Text, EEPROMAddress - 26, 1) & " ")
             Else
-                Buffer(1) = Asc(Mid$(txtNumLot.Text, EEPROMAddress1 - 28, 1) & " ")
+                Buffer(1) = Asc(Mid$(txtNumLot.Text, EEPROMAddress - 28, 1) & " ")
             End If
             SerialPort1.Write(Buffer, 0, 2)
             System.Threading.Thread.Sleep(60)
@@ -118,16 +118,16 @@ Partial Public Class frmMain
         Next
 
         'Write the Wafer Number ( 26, 25, 20, 19 , A
-        For EEPROMAddress1 = 35 To 38
+        For EEPROMAddress = 35 To 38
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1
+            Buffer(1) = EEPROMAddress
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
             Buffer(0) = &H4A
             ' Addresses 35 to 38 take characters 1 to 4; a shorter wafer text is padded with
             ' spaces.
-            Buffer(1) = Asc(Mid$(txtNumWafer.Text, EEPROMAddress1 - 34, 1) & " ")
+            Buffer(1) = Asc(Mid$(txtNumWafer.Text, EEPROMAddress - 34, 1) & " ")
             SerialPort1.Write(Buffer, 0, 2)
             System.Threading.Thread.Sleep(60)
             System.Windows.Forms.Application.DoEvents()
@@ -138,9 +138,9 @@ Partial Public Class frmMain
             txtSoftMesg.Text = txtSoftMesg.Text & Chr(Buffer(1)) & ",  " & vbCrLf
         Next
 
-        For EEPROMAddress1 = 86 To 100
+        For EEPROMAddress = 86 To 100
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1
+            Buffer(1) = EEPROMAddress
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
@@ -148,7 +148,7 @@ Partial Public Class frmMain
             ' Mod 6 cycles through the six FPGA boxes. It starts at box 2 for address 86 (86 Mod 6
             ' = 2), then runs 3, 4, 5, 0, 1, and continues without a break into the 101 to 116
             ' loop.
-            Buffer(1) = Hex2Dec(txtBoxFPGAArray(EEPROMAddress1 Mod 6).Text)
+            Buffer(1) = Hex2Dec(txtBoxFPGAArray(EEPROMAddress Mod 6).Text)
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
@@ -159,14 +159,14 @@ Partial Public Class frmMain
             txtSoftMesg.Text = txtSoftMesg.Text & Buffer(1) & ",  " & vbCrLf
         Next
 
-        For EEPROMAddress1 = 101 To 116
+        For EEPROMAddress = 101 To 116
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1
+            Buffer(1) = EEPROMAddress
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
             Buffer(0) = &H4A
-            Buffer(1) = Hex2Dec(txtBoxFPGAArray(EEPROMAddress1 Mod 6).Text)
+            Buffer(1) = Hex2Dec(txtBoxFPGAArray(EEPROMAddress Mod 6).Text)
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
@@ -177,20 +177,20 @@ Partial Public Class frmMain
             txtSoftMesg.Text = txtSoftMesg.Text & Buffer(1) & ",  " & vbCrLf
         Next
 
-        FPGAAddress = 0
-        ' This runs nine passes, from 117 to 133, with FPGAAddress going 0 to 8 over the nine
-        ' gamma boxes. Each value takes two addresses: the high byte at EEPROMAddress1, the low
+        GammaIndex = 0
+        ' This runs nine passes, from 117 to 133, with GammaIndex going 0 to 8 over the nine
+        ' gamma boxes. Each value takes two addresses: the high byte at EEPROMAddress, the low
         ' byte at the next.
-        For EEPROMAddress1 = 117 To 134 Step 2
+        For EEPROMAddress = 117 To 134 Step 2
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1
+            Buffer(1) = EEPROMAddress
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
             Buffer(0) = &H4A
             ' Each gamma value is sent high byte first, then low byte. For 1000 that is Fix(1000 /
             ' 256) = 3, then 1000 Mod 256 = 232.
-            Buffer(1) = Fix(Val(txtBoxGammaArray(FPGAAddress).Text) / 256)
+            Buffer(1) = Fix(Val(txtBoxGammaArray(GammaIndex).Text) / 256)
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
@@ -203,16 +203,16 @@ Partial Public Class frmMain
             System.Threading.Thread.Sleep(60)
 
             Buffer(0) = &H48
-            Buffer(1) = EEPROMAddress1 + 1
+            Buffer(1) = EEPROMAddress + 1
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(10)
             Buffer(0) = &H4A
-            Buffer(1) = Fix(Val(txtBoxGammaArray(FPGAAddress).Text) Mod 256)
+            Buffer(1) = Fix(Val(txtBoxGammaArray(GammaIndex).Text) Mod 256)
             SerialPort1.Write(Buffer, 0, 2)
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(60)
-            FPGAAddress = FPGAAddress + 1
+            GammaIndex = GammaIndex + 1
 
             Buffer(0) = &H77
             SerialPort1.Write(Buffer, 0, 1)

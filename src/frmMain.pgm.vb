@@ -29,7 +29,7 @@ Partial Public Class frmMain
 
         If Not SerialPort1.IsOpen Then SerialPort1.Open()
 
-        status = btnConnect()
+        status = ConnectToBootloader()
         Application.DoEvents()
 
         If Not status Then
@@ -52,7 +52,7 @@ Partial Public Class frmMain
     ''' Sends "E" at 9600 baud up to 20 times and succeeds once any reply contains "A". Each try can
     ''' poll for about 1.3 s, so a silent target takes roughly 25 s to fail.
     ''' </summary>
-    Private Function btnConnect() As Boolean
+    Private Function ConnectToBootloader() As Boolean
         Dim Found As Boolean
         Dim position As Integer
         Dim s As String
@@ -72,7 +72,7 @@ Partial Public Class frmMain
                 ExpectedByteCount = 3
                 SerialPortInit(cmbPort.Text, "9600")
 
-                btnConnect = False
+                ConnectToBootloader = False
                 For count = 1 To 20
                     Application.DoEvents()
                     .Write("E")
@@ -101,7 +101,7 @@ Partial Public Class frmMain
                     position = InStr(s, "A")
                     If position > 0 Then
                         Found = True
-                        btnConnect = True
+                        ConnectToBootloader = True
                         Exit For
                     End If
                 Next count
@@ -111,12 +111,12 @@ Partial Public Class frmMain
                     SerialPortInit(cmbPort.Text, "38400")
                     Msgs.Text = Msgs.Text & "Not Connected"
 
-                    btnConnect = False
+                    ConnectToBootloader = False
                     Exit Function
 
                 Else
                     Msgs.Text = Msgs.Text & "Connected" & vbNewLine
-                    btnConnect = True
+                    ConnectToBootloader = True
                     Exit Function
                 End If
 
@@ -365,7 +365,7 @@ LoadError:
         If Not SerialPort1.IsOpen Then SerialPort1.Open()
 
         Dim byteBuffer(1) As Byte
-        Dim lowbyte(1), highbyte(1) As Char
+        Dim highbyte(1), lowbyte(1) As Char
         Dim x, y As String
         byteBuffer(0) = &H51
 
@@ -384,10 +384,10 @@ LoadError:
             End If
         Loop
 
-        lowbyte = RxString.ToCharArray(0, 2)
-        highbyte = RxString.ToCharArray(3, 2)
-        x = New String(lowbyte)
-        y = New String(highbyte)
+        highbyte = RxString.ToCharArray(0, 2)
+        lowbyte = RxString.ToCharArray(3, 2)
+        x = New String(highbyte)
+        y = New String(lowbyte)
 
         ' The first hex pair is the high byte; "01" then "2C" gives 256 + 44 = 300.
         A2Ddata.Text = Hex2Dec(y) + Hex2Dec(x) * 256
@@ -562,7 +562,7 @@ LoadError:
 
     Private Function ReadFWVersion() As String
         Dim lowbyte(1) As Char
-        Dim dummy As String
+        Dim version As String
         Dim byteBuffer(9) As Byte
         If SerialTransmissionFlag = True Then
             Return ""
@@ -600,14 +600,14 @@ LoadError:
             End If
         Loop
 
-        dummy = ""
+        version = ""
         If RxString <> "" Then
             lowbyte = RxString.ToCharArray(0, 2)
             ' The first two reply characters become the version, so "12" shows as "1.2".
-            dummy = lowbyte(0) & "." & lowbyte(1)
+            version = lowbyte(0) & "." & lowbyte(1)
         End If
-        ReadFWVersion = dummy
-        txtFWversion.Text = dummy
+        ReadFWVersion = version
+        txtFWversion.Text = version
 
         SerialTransmissionFlag = False
 
@@ -626,7 +626,7 @@ LoadError:
     ''' </summary>
     Private Function ReadVGNRegister(ByVal RegAddr As Integer) As String
 
-        Dim lowbyte(1), highbyte(1) As Char
+        Dim highbyte(1), lowbyte(1) As Char
         Dim x, y As String
 
         ' Returns "" instead of interleaving with an exchange already in progress.
@@ -661,12 +661,12 @@ LoadError:
 
         ' Reply pairs are space separated, so the second pair starts at offset 3; the value is
         ' second + first × 256.
-        lowbyte = RxString.ToCharArray(0, 2)
+        highbyte = RxString.ToCharArray(0, 2)
 
-        highbyte = RxString.ToCharArray(3, 2)
+        lowbyte = RxString.ToCharArray(3, 2)
 
-        x = New String(lowbyte)
-        y = New String(highbyte)
+        x = New String(highbyte)
+        y = New String(lowbyte)
 
         ReadVGNRegister = Hex2Dec(y) + Hex2Dec(x) * 256
         SerialTransmissionFlag = False
