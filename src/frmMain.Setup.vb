@@ -222,7 +222,7 @@ Partial Public Class frmMain
 			lblGammaArray(J).BorderStyle = BorderStyle.Fixed3D
 			lblGammaArray(J).Width = 90
 			lblGammaArray(J).Height = 20
-			lblGammaArray(J).Text = "" & J.ToString("X") & "" & ""
+			lblGammaArray(J).Text = J.ToString("X")
 
 			If LabelTop > 420 Then
 				LabelTop = 8

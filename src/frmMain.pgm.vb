@@ -144,7 +144,6 @@ Partial Public Class frmMain
         Dim address As Long
         Dim recordType As Byte
         Dim done, k, j As Long
-        Dim x As String
         Dim extAddress As Long
 
         extAddress = 0
@@ -173,7 +172,6 @@ Partial Public Class frmMain
                 GoTo LoadError
             End If
 
-            x = record
             record = Mid(record, 2)
 
             ' Get the byte count off the front

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs that need the board, through frmMain and the board stand-in on a pty (BOARD_PORT), with
+''' What the program does with the board, through frmMain and the board stand-in on a pty (BOARD_PORT), with
 ''' the serial event pump running. One form stays connected to the board for these tests.
 ''' </summary>
 <Collection("frmMain")>

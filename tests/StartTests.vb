@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>The jobs that need no board: start, product choice, defaults file, gamma defaults, Program's refusals.</summary>
+''' <summary>What the program does without a board: start, product choice, defaults file, gamma defaults, Program's refusals.</summary>
 <Collection("frmMain")>
 Public Class StartTests
 
