@@ -381,7 +381,6 @@ Partial Public Class frmMain
         Dim allData As String = ""
         ' The 48 register values come first, each ended by CRLF, so that loading reads them from
         ' the first line; the text of txtSoftMesg follows them.
-        allData = ""
         For i = 0 To 47
             allData = allData & txtBoxArray(i).Text & ControlChars.NewLine
             System.Threading.Thread.Sleep(1)
